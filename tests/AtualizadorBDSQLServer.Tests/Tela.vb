@@ -1,0 +1,95 @@
+Imports System.Reflection
+Imports System.Threading
+
+''' <summary>
+''' Watches the program's open forms while a test drives it, so that no modal window hangs a run:
+''' each message box is read, kept in Mensagens and answered (Respostas, else OK); a dialog of a
+''' type given to Ao is handed to that action on its own thread.
+''' </summary>
+Friend NotInheritable Class Tela
+    Implements IDisposable
+
+    Public ReadOnly Mensagens As New List(Of String)
+    Public ReadOnly Respostas As New Queue(Of DialogResult)
+    Private ReadOnly acoes As New Dictionary(Of Type, Action(Of Form))
+    Private ReadOnly vistos As New HashSet(Of Form)
+    Private ReadOnly vigia As Thread
+    Private parar As Boolean
+
+    Public Sub New(ParamArray respostas As DialogResult())
+        For Each r In respostas
+            Me.Respostas.Enqueue(r)
+        Next
+        vigia = New Thread(AddressOf Vigiar) With {.IsBackground = True}
+        vigia.Start()
+    End Sub
+
+    Public Sub Ao(Of T As Form)(acao As Action(Of T))
+        SyncLock acoes
+            acoes(GetType(T)) = Sub(f) acao(DirectCast(f, T))
+        End SyncLock
+    End Sub
+
+    Public ReadOnly Property Texto As String
+        Get
+            SyncLock Mensagens
+                Return String.Join(vbLf, Mensagens)
+            End SyncLock
+        End Get
+    End Property
+
+    Private Sub Vigiar()
+        Dim caixa = GetType(MessageBox).GetNestedType("MessageBoxForm", BindingFlags.NonPublic)
+        Dim campoTexto = caixa.GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)
+        Do Until parar
+            Dim abertas As Form() = {}
+            Try
+                abertas = Application.OpenForms.Cast(Of Form).ToArray()
+            Catch ex As InvalidOperationException
+            End Try
+            For Each f In abertas
+                If vistos.Contains(f) OrElse Not f.IsHandleCreated OrElse Not f.Visible Then Continue For
+                Dim acao As Action(Of Form) = Nothing
+                If f.GetType() Is caixa Then
+                    vistos.Add(f)
+                    SyncLock Mensagens
+                        Mensagens.Add(CStr(campoTexto.GetValue(f)))
+                    End SyncLock
+                    Dim resposta = If(Respostas.Count > 0, Respostas.Dequeue(), DialogResult.OK)
+                    f.BeginInvoke(Sub() f.DialogResult = resposta)
+                Else
+                    SyncLock acoes
+                        acoes.TryGetValue(f.GetType(), acao)
+                    End SyncLock
+                    If acao IsNot Nothing Then
+                        vistos.Add(f)
+                        f.BeginInvoke(Sub() acao(f))
+                    End If
+                End If
+            Next
+            Thread.Sleep(100)
+        Loop
+    End Sub
+
+    ''' <summary>Lets the calling thread's forms handle their messages for a while.</summary>
+    Public Shared Sub Esperar(milissegundos As Integer)
+        Dim fim = Now.AddMilliseconds(milissegundos)
+        Do While Now < fim
+            Application.DoEvents()
+            Thread.Sleep(20)
+        Loop
+    End Sub
+
+    Public Shared Function Controle(Of T As Control)(tela As Control, nome As String) As T
+        Return DirectCast(tela.Controls.Find(nome, True).Single(), T)
+    End Function
+
+    Public Shared Function Chamar(alvo As Object, metodo As String, ParamArray argumentos As Object()) As Object
+        Return alvo.GetType().GetMethod(metodo, BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.Instance).Invoke(alvo, argumentos)
+    End Function
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        parar = True
+        vigia.Join()
+    End Sub
+End Class
