@@ -86,7 +86,7 @@ Module AbrirPastasDoSistemaPadrao
             ' Moves each listed path under Local, e.g. with Local "D:\Sis", "C:\Taltedex_\Fotos"
             ' becomes "D:\Sis\Fotos". The Replace is case-sensitive.
             allContent = allContent.Replace("C:\Taltedex_", Local) 'procura e substitui para local onde sistema instalado
-            Dim cadalinha() As String = allContent.Split("|")
+            Dim cadalinha() As String = allContent.Trim().Split("|")
             For Each pasta In cadalinha
                 If Not System.IO.Directory.Exists(pasta) Then
                     System.IO.Directory.CreateDirectory(pasta)

@@ -320,7 +320,7 @@ Public Class Form1
         txtServidor.Text = "."
         txtNomeBancoDados.Text = "COMERCIAL"
         txtUsuarioBanco.Text = "sa"
-        txtSenhaBanco.Text = "SUA_SENHA_AQUI"
+        txtSenhaBanco.Text = "<SENHA_DO_BANCO>"
 
         Banco_Dados.server = txtServidor.Text
         Banco_Dados.database = txtNomeBancoDados.Text

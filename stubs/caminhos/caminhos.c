@@ -1,0 +1,159 @@
+/*
+ * Stand-in for Windows paths (loaded with LD_PRELOAD): the program names its folders the
+ * Windows way ("C:\Taltedex_\Atualizacao\..."). Every path given to these libc calls that holds
+ * a backslash is rewritten: "\" becomes "/", and a drive "C:" (also when a relative path was
+ * made absolute before it, as in "/dir/C:\x") becomes the folder named in UNIDADE_C, or the
+ * working folder's "C:" when it is unset. As on Windows, mkdir of such a path also creates its
+ * missing parents.
+ */
+#define _GNU_SOURCE
+#include <dlfcn.h>
+#include <dirent.h>
+#include <errno.h>
+#include <fcntl.h>
+#include <limits.h>
+#include <stdarg.h>
+#include <stdio.h>
+#include <stdlib.h>
+#include <string.h>
+#include <sys/stat.h>
+#include <sys/types.h>
+#include <utime.h>
+#include <sys/time.h>
+#include <unistd.h>
+
+#define REAL(tipo, nome, ...) \
+    static tipo (*real)(__VA_ARGS__); \
+    if (!real) real = (tipo (*)(__VA_ARGS__))dlsym(RTLD_NEXT, nome)
+
+static const char *mapear(const char *p, char *buf)
+{
+    if (!p || !strchr(p, '\\'))
+        return p;
+    const char *resto = p;
+    const char *raiz = NULL;
+    for (const char *c = p; c[0]; c++) {
+        if ((c[0] == 'C' || c[0] == 'c') && c[1] == ':' && (c[2] == '\\' || c[2] == '\0') &&
+            (c == p || c[-1] == '/')) {
+            resto = c + 2;
+            raiz = getenv("UNIDADE_C");
+            if (!raiz || !*raiz)
+                raiz = "C:";
+        }
+    }
+    size_t n = 0;
+    if (raiz) {
+        n = strlen(raiz);
+        if (n >= PATH_MAX)
+            return p;
+        memcpy(buf, raiz, n);
+    }
+    for (; *resto && n < PATH_MAX - 1; resto++)
+        buf[n++] = *resto == '\\' ? '/' : *resto;
+    buf[n] = '\0';
+    return buf;
+}
+
+static void criar_pais(const char *caminho)
+{
+    REAL(int, "mkdir", const char *, mode_t);
+    char parte[PATH_MAX];
+    strncpy(parte, caminho, PATH_MAX - 1);
+    parte[PATH_MAX - 1] = '\0';
+    for (char *c = parte + 1; *c; c++) {
+        if (*c == '/') {
+            *c = '\0';
+            real(parte, 0777);
+            *c = '/';
+        }
+    }
+}
+
+int mkdir(const char *p, mode_t m)
+{
+    REAL(int, "mkdir", const char *, mode_t);
+    char b[PATH_MAX];
+    const char *q = mapear(p, b);
+    if (q != p)
+        criar_pais(q);
+    return real(q, m);
+}
+
+int open(const char *p, int f, ...)
+{
+    REAL(int, "open", const char *, int, ...);
+    char b[PATH_MAX];
+    va_list a;
+    va_start(a, f);
+    mode_t m = (f & (O_CREAT | O_TMPFILE)) ? va_arg(a, mode_t) : 0;
+    va_end(a);
+    return real(mapear(p, b), f, m);
+}
+
+int open64(const char *p, int f, ...)
+{
+    REAL(int, "open64", const char *, int, ...);
+    char b[PATH_MAX];
+    va_list a;
+    va_start(a, f);
+    mode_t m = (f & (O_CREAT | O_TMPFILE)) ? va_arg(a, mode_t) : 0;
+    va_end(a);
+    return real(mapear(p, b), f, m);
+}
+
+FILE *fopen(const char *p, const char *m)
+{
+    REAL(FILE *, "fopen", const char *, const char *);
+    char b[PATH_MAX];
+    return real(mapear(p, b), m);
+}
+
+#define UM(tipo, nome, ...) \
+    { REAL(tipo, #nome, const char *, ##__VA_ARGS__); char b[PATH_MAX]; return real(mapear(p, b) ARGS); }
+
+#define ARGS
+int rmdir(const char *p) UM(int, rmdir)
+int unlink(const char *p) UM(int, unlink)
+int chdir(const char *p) UM(int, chdir)
+DIR *opendir(const char *p) UM(DIR *, opendir)
+#undef ARGS
+#define ARGS , m
+int access(const char *p, int m) UM(int, access, int)
+int chmod(const char *p, mode_t m) UM(int, chmod, mode_t)
+#undef ARGS
+#define ARGS , s
+int stat(const char *p, struct stat *s) UM(int, stat, struct stat *)
+int lstat(const char *p, struct stat *s) UM(int, lstat, struct stat *)
+int utime(const char *p, const struct utimbuf *s) UM(int, utime, const struct utimbuf *)
+int utimes(const char *p, const struct timeval s[2]) UM(int, utimes, const struct timeval *)
+char *realpath(const char *p, char *s) UM(char *, realpath, char *)
+#undef ARGS
+#undef UM
+
+int __xstat64(int v, const char *p, struct stat64 *s)
+{
+    REAL(int, "__xstat64", int, const char *, struct stat64 *);
+    char b[PATH_MAX];
+    return real(v, mapear(p, b), s);
+}
+
+int __lxstat64(int v, const char *p, struct stat64 *s)
+{
+    REAL(int, "__lxstat64", int, const char *, struct stat64 *);
+    char b[PATH_MAX];
+    return real(v, mapear(p, b), s);
+}
+
+int utimensat(int d, const char *p, const struct timespec t[2], int f)
+{
+    REAL(int, "utimensat", int, const char *, const struct timespec *, int);
+    char b[PATH_MAX];
+    return real(d, mapear(p, b), t, f);
+}
+
+int rename(const char *de, const char *para)
+{
+    REAL(int, "rename", const char *, const char *);
+    char b1[PATH_MAX], b2[PATH_MAX];
+    return real(mapear(de, b1), mapear(para, b2));
+}
