@@ -58,9 +58,12 @@ Public Class Motor
         Return Path.Combine(Programa.PastaDados, nome & EXTENSAO)
     End Function
 
-    ''' <summary>Opens a database as the current one (master and the other system ones are empty).</summary>
-    Public Sub Usar(nomeBanco As String)
-        If con IsNot Nothing AndAlso banco = nomeBanco Then Return
+    ''' <summary>
+    ''' Opens a database as the current one (master and the other system ones are empty); a reset
+    ''' from the client's pool opens it again, so a database made again is seen anew.
+    ''' </summary>
+    Public Sub Usar(nomeBanco As String, Optional reabrir As Boolean = False)
+        If con IsNot Nothing AndAlso banco = nomeBanco AndAlso Not reabrir Then Return
         con?.Dispose()
         banco = nomeBanco
         Dim fonte = If(BancosSistema.Contains(nomeBanco), ":memory:", Arquivo(nomeBanco))

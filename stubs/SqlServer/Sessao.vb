@@ -22,7 +22,7 @@ Public Class Sessao
                 Dim tipo, estado As Byte
                 Dim dados = LerMensagem(tipo, estado)
                 If dados Is Nothing Then Exit Do
-                If (estado And &H8) <> 0 AndAlso motor IsNot Nothing Then motor.Usar(bancoLogin)
+                If (estado And &H8) <> 0 AndAlso motor IsNot Nothing Then motor.Usar(bancoLogin, True)
                 Select Case tipo
                     Case &H12 : ResponderPrelogin()
                     Case &H10 : If Not ResponderLogin(dados) Then Exit Do

@@ -7,11 +7,11 @@ Public Class Form1Tests
             Dim form = Programa.Forms.Form1
             form.Show()
             Tela.Controle(Of TextBox)(form, "TextBox1").Text = "C:\Novo"
-            Tela.Controle(Of Button)(form, "Button1").PerformClick()
+            Tela.Clicar(form, "Button1")
             Dim lista = File.ReadAllText("C:\Taltedex_\Atualizacao\ListadePasta.txt").Trim().Split("|"c)
             Assert.Equal({"Atualizacao", "Fotos"}, lista.Select(Function(p) Path.GetFileName(p)).OrderBy(Function(p) p))
             File.Copy("C:\Taltedex_\Atualizacao\ListadePasta.txt", Application.StartupPath & "\ListadePasta.txt", True)
-            Tela.Controle(Of Button)(form, "Button2").PerformClick()
+            Tela.Clicar(form, "Button2")
             Assert.True(Directory.Exists("C:\Novo\Fotos"))
             Assert.True(Directory.Exists("C:\Novo\Atualizacao"))
             form.Dispose()

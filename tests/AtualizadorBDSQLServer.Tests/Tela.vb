@@ -48,10 +48,12 @@ Friend NotInheritable Class Tela
             Catch ex As InvalidOperationException
             End Try
             For Each f In abertas
-                If vistos.Contains(f) OrElse Not f.IsHandleCreated OrElse Not f.Visible Then Continue For
+                If Not f.IsHandleCreated OrElse Not f.Visible Then Continue For
+                SyncLock vistos
+                    If Not vistos.Add(f) Then Continue For
+                End SyncLock
                 Dim acao As Action(Of Form) = Nothing
                 If f.GetType() Is caixa Then
-                    vistos.Add(f)
                     SyncLock Mensagens
                         Mensagens.Add(CStr(campoTexto.GetValue(f)))
                     End SyncLock
@@ -62,8 +64,17 @@ Friend NotInheritable Class Tela
                         acoes.TryGetValue(f.GetType(), acao)
                     End SyncLock
                     If acao IsNot Nothing Then
-                        vistos.Add(f)
-                        f.BeginInvoke(Sub() acao(f))
+                        ' A form still loading may be showing a message box; it is handed on
+                        ' only once that box is answered.
+                        f.BeginInvoke(Sub()
+                                          If Application.OpenForms.Cast(Of Form).Any(Function(x) x.GetType() Is caixa) Then
+                                              SyncLock vistos
+                                                  vistos.Remove(f)
+                                              End SyncLock
+                                          Else
+                                              acao(f)
+                                          End If
+                                      End Sub)
                     End If
                 End If
             Next
@@ -84,12 +95,21 @@ Friend NotInheritable Class Tela
         Return DirectCast(tela.Controls.Find(nome, True).Single(), T)
     End Function
 
+    ''' <summary>Clicks a button as the user does, whether or not the window is on top.</summary>
+    Public Shared Sub Clicar(tela As Control, nome As String)
+        Chamar(Controle(Of Control)(tela, nome), "OnClick", EventArgs.Empty)
+    End Sub
+
     Public Shared Function Chamar(alvo As Object, metodo As String, ParamArray argumentos As Object()) As Object
         Return alvo.GetType().GetMethod(metodo, BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.Instance).Invoke(alvo, argumentos)
     End Function
 
+    ''' <summary>Stops watching and closes every form still open, so the next test starts anew.</summary>
     Public Sub Dispose() Implements IDisposable.Dispose
         parar = True
         vigia.Join()
+        For Each f In Application.OpenForms.Cast(Of Form).ToArray()
+            If f.InvokeRequired Then f.Invoke(Sub() f.Dispose()) Else f.Dispose()
+        Next
     End Sub
 End Class
