@@ -177,7 +177,8 @@ Public Class Motor
     Private Function NovoComando(sql As String) As SqliteCommand
         Dim cmd = con.CreateCommand()
         cmd.CommandText = sql
-        For Each m As Text.RegularExpressions.Match In Text.RegularExpressions.Regex.Matches(sql, "@[\w@#$]+")
+        Dim semTextos = Text.RegularExpressions.Regex.Replace(sql, "'([^']|'')*'", "''")
+        For Each m As Text.RegularExpressions.Match In Text.RegularExpressions.Regex.Matches(semTextos, "@[\w@#$]+")
             Dim nome = m.Value.ToLowerInvariant()
             If cmd.Parameters.Contains(nome) Then Continue For
             If Not variaveis.ContainsKey(nome) Then Throw New ErroSql(137, $"Must declare the scalar variable ""{m.Value}"".", 15)

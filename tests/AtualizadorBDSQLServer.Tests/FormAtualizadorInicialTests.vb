@@ -137,3 +137,46 @@ Public Class FormAtualizadorInicialTests
         End Using
     End Sub
 End Class
+
+Public Class AtualizarTests
+
+    <Fact>
+    Public Sub Atualizar_traz_o_banco_ao_nivel_da_estrutura_exportada()
+        Pastas.Limpar()
+        Banco.Recriar("COMERCIAL")
+        Banco.Recriar("REFERENCIA", "referencia.sql")
+        Pastas.Exportar("REFERENCIA")
+        Banco.Recriar("COMERCIAL", "comercial.sql")
+        Directory.CreateDirectory(Pastas.Atualizacao & "\Incluir_Configuracoes")
+        File.WriteAllText(Pastas.Atualizacao & "\Incluir_Configuracoes\UsarBalanca.txt", "UsarBalanca" & vbLf & "Nao" & vbLf & "Usa balanca no caixa")
+        Pastas.CopiarImportar()
+        Banco.Conectar("COMERCIAL")
+        Using janelas As New Tela()
+            Dim listadas As String() = Nothing
+            janelas.Ao(Of formConfiguracaoSistema)(Sub(f) listadas = Tela.Controle(Of ListView)(f, "lstConfiguracao").Items.Cast(Of ListViewItem).Select(Function(i) i.SubItems(1).Text).ToArray())
+            Dim form = Programa.Forms.FormAtualizadorInicial
+            form.Show()
+            Tela.Clicar(form, "Button1")
+            Tela.Esperar(500)
+
+            Assert.Single(Directory.GetFiles(Pastas.Atualizacao & "\Backup", "COMERCIAL*.BAK"))
+            Assert.Equal(0, CInt(Banco.Valor("COMERCIAL", "SELECT COUNT(*) FROM tblIBGE")) - 1)
+            Assert.Equal("nvarchar", Pastas.Coluna("COMERCIAL", "tblGrupoProduto", "Impressora")("TIPO"))
+            Assert.Equal(-1, CInt(Pastas.Coluna("COMERCIAL", "tblGrupoProduto", "Impressora")("TAMANHO")))
+            Assert.Equal("Cozinha", Banco.Valor("COMERCIAL", "SELECT Impressora FROM tblGrupoProduto WHERE Cod = 1"))
+            Assert.Equal(100, CInt(Pastas.Coluna("COMERCIAL", "tblCadastroCaixa", "NomePc")("TAMANHO")))
+            Assert.Equal("PC1", Banco.Valor("COMERCIAL", "SELECT NomePc FROM tblCadastroCaixa"))
+            Assert.Equal(0.0, CDbl(Banco.Valor("COMERCIAL", "SELECT ValorTotal FROM tblProdVendido")))
+            Assert.Equal(1, CInt(Banco.Valor("COMERCIAL", "SELECT COUNT(*) FROM tblProdVendido")))
+            Assert.Equal("7", Banco.Valor("COMERCIAL", "SELECT CodigoCaixa FROM tblAberturaCaixa"))
+            Assert.Equal("EXEMPLO SOFTWARE LTDA", Banco.Valor("COMERCIAL", "SELECT RasaoSocial FROM tblSoftwereHouse WHERE Cod = 1"))
+            Assert.Equal("", Banco.Valor("COMERCIAL", "SELECT CodigoCliente FROM tblCortesia"))
+            Assert.Equal("Nao", Banco.Valor("COMERCIAL", "SELECT Definicao FROM tblConfiguracaoGeral WHERE Descricao = 'UsarBalanca'"))
+            Assert.Equal({"UsarBalanca"}, listadas)
+            Dim resumo = Tela.Controle(Of TextBox)(form, "txtScript").Text
+            Assert.Contains("Foram criadas 6 novas tabelas!", resumo)
+            Assert.Contains("Foram criadas 1 novas colunas.", resumo)
+            Assert.Contains("Foram atualizadas 1 colunas.", resumo)
+        End Using
+    End Sub
+End Class
