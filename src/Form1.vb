@@ -1811,7 +1811,7 @@ insert into tblSoftwereHouse (RasaoSocial, NomeFantasia,
 
 
             Dim Descubrir_se_achou_registro As Integer = 0
-            Dim foundItems As ListViewItem = lstPasta.FindItemWithText(StrNome, False, 0, True)
+            Dim foundItems As ListViewItem = lstPasta.FindItemWithText(StrNome, True, 0, True)
             If foundItems Is Nothing Then
                 MsgBox("Não achou a tabela " & StrNome & "")
             Else

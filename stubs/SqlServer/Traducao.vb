@@ -41,6 +41,8 @@ Public Module Traducao
             Case texto.StartsWith("NOT NULL constraint failed:")
                 Dim partes = sobra("NOT NULL constraint failed:").Split("."c)
                 Return New ErroSql(515, $"Cannot insert the value NULL into column '{partes.Last()}', table '{partes.First()}'; column does not allow nulls.")
+            Case texto.StartsWith("IDENTITY_INSERT ")
+                Return New ErroSql(544, $"Cannot insert explicit value for identity column in table '{sobra("IDENTITY_INSERT ")}' when IDENTITY_INSERT is set to OFF.")
             Case texto.StartsWith("Cannot add a NOT NULL column")
                 Return New ErroSql(4901, "ALTER TABLE only allows columns to be added that can contain nulls, or have a DEFAULT definition specified.")
             Case Else
@@ -240,7 +242,7 @@ Public Module Traducao
 
     ''' <summary>
     ''' IDENTITY(seed, step): the numbers live in __identidade, and a trigger gives each new row
-    ''' that has none the next one.
+    ''' the next one; a value given for that column is refused, as with IDENTITY_INSERT off.
     ''' </summary>
     Private Function Identidade(tabela As String, c As ColumnDefinition) As IEnumerable(Of String)
         If c.IdentityOptions Is Nothing Then Return {}
@@ -253,10 +255,11 @@ Public Module Traducao
         Dim col = Nome(c.ColumnIdentifier.Value)
         Dim onde = "tabela = " & Literal(tabela)
         Return {$"INSERT INTO __identidade VALUES ({Literal(tabela)}, {Literal(c.ColumnIdentifier.Value)}, {semente}, {passo}, NULL)",
+                $"CREATE TRIGGER {Nome("__identidade_explicita_" & tabela)} BEFORE INSERT ON {Nome(tabela)} WHEN NEW.{col} IS NOT NULL BEGIN " &
+                $"SELECT RAISE(ABORT, {Literal("IDENTITY_INSERT " & tabela)}); END",
                 $"CREATE TRIGGER {Nome("__identidade_" & tabela)} AFTER INSERT ON {Nome(tabela)} BEGIN " &
-                $"UPDATE __identidade SET atual = CASE WHEN NEW.{col} IS NOT NULL THEN max(ifnull(atual, NEW.{col}), NEW.{col}) " &
-                $"WHEN atual IS NULL THEN semente ELSE atual + passo END WHERE {onde}; " &
-                $"UPDATE {Nome(tabela)} SET {col} = (SELECT atual FROM __identidade WHERE {onde}) WHERE rowid = NEW.rowid AND NEW.{col} IS NULL; END"}
+                $"UPDATE __identidade SET atual = CASE WHEN atual IS NULL THEN semente ELSE atual + passo END WHERE {onde}; " &
+                $"UPDATE {Nome(tabela)} SET {col} = (SELECT atual FROM __identidade WHERE {onde}) WHERE rowid = NEW.rowid; END"}
     End Function
 
     Public Function CriarTabela(s As CreateTableStatement, existe As Func(Of String, Boolean)) As IEnumerable(Of String)

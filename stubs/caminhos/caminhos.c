@@ -5,6 +5,9 @@
  * made absolute before it, as in "/dir/C:\x") becomes the folder named in UNIDADE_C, or the
  * working folder's "C:" when it is unset. As on Windows, mkdir of such a path also creates its
  * missing parents.
+ * It also stands in for the shell opening a web address: Mono runs an address given to
+ * Process.Start as a program, so a program path holding "http://" or "https://" is found and,
+ * when run, becomes "xdg-open <address>" (the default browser found on PATH).
  */
 #define _GNU_SOURCE
 #include <dlfcn.h>
@@ -117,12 +120,48 @@ int unlink(const char *p) UM(int, unlink)
 int chdir(const char *p) UM(int, chdir)
 DIR *opendir(const char *p) UM(DIR *, opendir)
 #undef ARGS
+static const char *endereco(const char *p)
+{
+    const char *e = p ? strstr(p, "http://") : NULL;
+    return e ? e : (p ? strstr(p, "https://") : NULL);
+}
+
+int access(const char *p, int m)
+{
+    REAL(int, "access", const char *, int);
+    char b[PATH_MAX];
+    if (endereco(p))
+        return 0;
+    return real(mapear(p, b), m);
+}
+
+int execve(const char *p, char *const argv[], char *const envp[])
+{
+    REAL(int, "execve", const char *, char *const *, char *const *);
+    const char *e = endereco(p);
+    if (e) {
+        char *navegador[] = {"xdg-open", (char *)e, NULL};
+        environ = (char **)envp;
+        return execvp("xdg-open", navegador);
+    }
+    return real(p, argv, envp);
+}
+
 #define ARGS , m
-int access(const char *p, int m) UM(int, access, int)
 int chmod(const char *p, mode_t m) UM(int, chmod, mode_t)
 #undef ARGS
 #define ARGS , s
-int stat(const char *p, struct stat *s) UM(int, stat, struct stat *)
+int stat(const char *p, struct stat *s)
+{
+    REAL(int, "stat", const char *, struct stat *);
+    char b[PATH_MAX];
+    if (endereco(p)) {
+        memset(s, 0, sizeof *s);
+        s->st_mode = S_IFREG | 0755;
+        return 0;
+    }
+    return real(mapear(p, b), s);
+}
 int lstat(const char *p, struct stat *s) UM(int, lstat, struct stat *)
 int utime(const char *p, const struct utimbuf *s) UM(int, utime, const struct utimbuf *)
 int utimes(const char *p, const struct timeval s[2]) UM(int, utimes, const struct timeval *)

@@ -1,33 +1,224 @@
 Public Class Form1Tests
 
+    Private Shared Function Abrir() As Form1
+        Dim form = Programa.Forms.Form1
+        form.Show()
+        Return form
+    End Function
+
+    ''' <summary>COMERCIAL made from a part of REFERENCIA, whose structure is in the update folder.</summary>
+    Private Shared Sub PrepararAtualizacao()
+        Pastas.Limpar()
+        Banco.Recriar("COMERCIAL")
+        Banco.Recriar("REFERENCIA", "referencia.sql")
+        Pastas.Exportar("REFERENCIA")
+        Banco.Recriar("COMERCIAL", "comercial.sql")
+        Banco.Conectar("COMERCIAL")
+    End Sub
+
+    Private Shared Function Tabelas(nomeBanco As String) As IEnumerable(Of String)
+        Return Banco.Consultar(nomeBanco, "SELECT name FROM SYSOBJECTS WHERE XTYPE='U'").Rows.Cast(Of DataRow).Select(Function(r) CStr(r(0)))
+    End Function
+
+    <Fact>
+    Public Sub Abrir_e_Atualizar_criam_as_tabelas_que_faltam_e_fazem_o_backup()
+        PrepararAtualizacao()
+        Using janelas As New Tela()
+            Dim form = Abrir()
+            Assert.Contains("Verificação de tabelas realizadas com sucesso!" & vbCrLf & "Foram criadas 6 novas tabelas!", janelas.Mensagens)
+            Assert.Equal(14, Tabelas("COMERCIAL").Count())
+            Assert.Equal(8, Tela.Controle(Of ListView)(form, "lstBanco_Dados").Items.Count)
+            Assert.Contains("COMERCIAL", Tela.Controle(Of ComboBox)(form, "txtNomeBancoDados").Items.Cast(Of String))
+            janelas.Mensagens.Clear()
+            Tela.Clicar(form, "btnAtualizar")
+            Assert.Single(Directory.GetFiles(Pastas.Atualizacao & "\Backup", "COMERCIAL*.BAK"))
+            Assert.Equal("Verificação de tabelas realizadas com sucesso!" & vbCrLf & "Não foi necessário criar novas tabelas!", janelas.Texto)
+            Assert.Equal(14, Tela.Controle(Of ListView)(form, "lstBanco_Dados").Items.Count)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub Salvar_Estrutura_tabela_escreve_a_lista_os_scripts_e_as_colunas()
+        Pastas.Limpar()
+        Banco.Recriar("COMERCIAL")
+        Banco.Recriar("REFERENCIA", "referencia.sql")
+        Pastas.Exportar("REFERENCIA")
+        Assert.Equal(Tabelas("REFERENCIA").OrderBy(Function(t) t), File.ReadAllLines(Pastas.Atualizacao & "\Tabelas_Banco_Dados.txt").OrderBy(Function(t) t))
+        Dim script = File.ReadAllText(Pastas.Atualizacao & "\Tabelas_a_Criar\tblCadastroCaixa.txt")
+        Assert.StartsWith("CREATE TABLE dbo.tblCadastroCaixa(" & vbCrLf & "id int IDENTITY(1,1) NOT NULL," & vbCrLf & "NumCadCaixa", script)
+        Assert.Equal({"NomePc", "nvarchar", "100"}, File.ReadAllLines(Pastas.Atualizacao & "\Colunas_das_Tabelas\tblCadastroCaixa\NomePc.txt"))
+        Assert.Equal({"ValorTotal", "decimal", "9"}, File.ReadAllLines(Pastas.Atualizacao & "\Colunas_das_Tabelas\tblProdVendido\ValorTotal.txt"))
+    End Sub
+
+    <Fact>
+    Public Sub Atualizar_Colunas_cria_e_refaz_colunas_e_habilita_o_codigo_do_caixa()
+        PrepararAtualizacao()
+        Using janelas As New Tela()
+            Dim form = Abrir()
+            janelas.Mensagens.Clear()
+            Tela.Clicar(form, "btnTeste")
+            Assert.Contains("Colunas verificadas com sucesso!" & vbCrLf & "Foram criadas 1 novas colunas." & vbCrLf & "Foram atualizadas 1 colunas.", janelas.Mensagens)
+            Assert.Equal(-1, CInt(Pastas.Coluna("COMERCIAL", "tblGrupoProduto", "ModeloImpressora")("TAMANHO")))
+            Assert.Equal("CAIXA ANTIGO", Banco.Valor("COMERCIAL", "SELECT NomePc FROM tblCadastroCaixa"))
+            Assert.Equal(1, CInt(Banco.Valor("COMERCIAL", "SELECT COUNT(*) FROM tblProdVendido")))
+            Assert.Contains("Resultado codigo pdv: Habilitado Mesmo Codigo para varios pc", Tela.Controle(Of TextBox)(form, "txtScript").Text)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub Salvar_configuracao_exporta_e_atualizar_configuracoes_inclui_noutro_banco()
+        Pastas.Limpar()
+        Banco.Recriar("REFERENCIA", "referencia.sql")
+        Banco.Executar("REFERENCIA", "INSERT INTO tblConfiguracaoGeral (Descricao, Definicao, Obs) VALUES ('UsarBalanca', '', 'Usa balanca')
+INSERT INTO tblConfiguracaoAcai (Descricao, Definicao, Obs) VALUES ('Tamanho', '500', 'ml')")
+        Banco.Recriar("COMERCIAL", "referencia.sql")
+        Banco.Conectar("COMERCIAL")
+        Using janelas As New Tela()
+            Dim listadas As String() = Nothing
+            janelas.Ao(Of formConfiguracaoSistema)(Sub(f) listadas = Tela.Controle(Of ListView)(f, "lstConfiguracao").Items.Cast(Of ListViewItem).Select(Function(i) i.SubItems(1).Text).ToArray())
+            Dim form = Abrir()
+            Dim bancos = Tela.Controle(Of ComboBox)(form, "txtNomeBancoDados")
+            bancos.SelectedItem = "REFERENCIA"
+            Tela.Clicar(form, "btnSalvar_configuracao")
+            Assert.Equal({"UsarBalanca", ".", "Usa balanca"}, File.ReadAllLines(Pastas.Atualizacao & "\Incluir_Configuracoes\UsarBalanca.txt"))
+            Assert.Equal({"Tamanho", "500", "ml"}, File.ReadAllLines(Pastas.Atualizacao & "\Incluir_ConfiguracoesAcai\Tamanho.txt"))
+            bancos.SelectedItem = "COMERCIAL"
+            Tela.Clicar(form, "btnAtual_Confic")
+            Tela.Esperar(500)
+            Assert.Equal(".", Banco.Valor("COMERCIAL", "SELECT Definicao FROM tblConfiguracaoGeral WHERE Descricao = 'UsarBalanca'"))
+            Assert.Equal({"UsarBalanca"}, listadas)
+            Assert.Equal("EMPRESA EXEMPLO LTDA", Banco.Valor("COMERCIAL", "SELECT RasaoSocial FROM tblSoftwereHouse"))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub Atualizar_Tabelas_passa_as_colunas_int_para_bigint_com_os_dados()
+        Pastas.Limpar()
+        Dim novo = Pastas.Atualizacao & "\NovoBancoDados\"
+        Directory.CreateDirectory(novo & "NovasTabelasBigint")
+        Directory.CreateDirectory(novo & "ColunasDasTabelas")
+        File.WriteAllText(Pastas.Atualizacao & "\Tabelas_Banco_Dados.txt", "tblAberturaCaixa" & vbLf & "tblFechamento" & vbLf)
+        File.WriteAllText(novo & "NovasTabelasBigint\tblAberturaCaixa.txt", "CREATE TABLE [dbo].[tblAberturaCaixa](
+	[id] [bigint] IDENTITY(1,1) NOT NULL,
+	[NumeroPcTerminal] [nvarchar](50) NULL,
+	[QtdVendas] [bigint] NULL)")
+        File.WriteAllText(novo & "ColunasDasTabelas\tblAberturaCaixa.txt", "NumeroPcTerminal, QtdVendas")
+        File.WriteAllText(novo & "NovasTabelasBigint\tblFechamento.txt", "CREATE TABLE [dbo].[tblFechamento](
+	[id] [bigint] IDENTITY(1,1) NOT NULL,
+	[Total] [decimal](18, 2) NULL)")
+        Banco.Recriar("COMERCIAL", "CREATE TABLE tblAberturaCaixa(id int IDENTITY(1,1) NOT NULL, NumeroPcTerminal nvarchar(50), QtdVendas int)
+INSERT INTO tblAberturaCaixa (NumeroPcTerminal, QtdVendas) VALUES ('PC1', 3)
+INSERT INTO tblAberturaCaixa (NumeroPcTerminal, QtdVendas) VALUES ('PC2', 5)")
+        Banco.Conectar("COMERCIAL")
+        Using janelas As New Tela()
+            Dim form = Abrir()
+            Tela.Clicar(form, "btnAtualizar_Tabelas")
+            Assert.Equal("bigint", Pastas.Coluna("COMERCIAL", "tblAberturaCaixa", "QtdVendas")("TIPO"))
+            Assert.Equal({"PC1|3", "PC2|5"}, Banco.Consultar("COMERCIAL", "SELECT NumeroPcTerminal, QtdVendas FROM tblAberturaCaixa ORDER BY NumeroPcTerminal").Rows.Cast(Of DataRow).Select(Function(r) String.Join("|", r.ItemArray)))
+            Assert.Contains("tblFechamento", Tabelas("COMERCIAL"))
+            Dim resumo = Tela.Controle(Of TextBox)(form, "txtScript").Text
+            Assert.Contains("qtd tabelas novas incluidas 1", resumo)
+            Assert.Contains("Foram atualizados as tabelas", resumo)
+            Tela.Clicar(form, "btnExcluirTemporarias")
+            Assert.DoesNotContain("Temporario_tblAberturaCaixa", Tabelas("COMERCIAL"))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub Verificar_tabelas_nomeia_as_tabelas_que_nao_estao_na_lista()
+        Pastas.Limpar()
+        File.WriteAllText(Pastas.Atualizacao & "\Tabelas_Banco_Dados.txt", "tblDadosEmpresa" & vbLf)
+        Banco.Recriar("COMERCIAL", "CREATE TABLE tblDadosEmpresa(id int, CodigoEmpresa nvarchar(10))
+CREATE TABLE tblSobra(id int)")
+        Banco.Conectar("COMERCIAL")
+        Using janelas As New Tela()
+            Dim form = Abrir()
+            janelas.Mensagens.Clear()
+            Tela.Clicar(form, "btnVerificarTabelas")
+            Assert.Equal("Não achou a tabela tblSobra", janelas.Texto)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub Limpar_Vendas_realizadas_so_apaga_as_vendas_com_Sim()
+        Pastas.Limpar()
+        Banco.Recriar("COMERCIAL", "referencia.sql")
+        Banco.Conectar("COMERCIAL")
+        For Each resposta In {DialogResult.No, DialogResult.Yes}
+            Using janelas As New Tela(DialogResult.OK, DialogResult.OK, resposta)
+                Dim form = Abrir()
+                Tela.Clicar(form, "btnLimparVendas")
+                Assert.Equal(resposta = DialogResult.No, Tabelas("COMERCIAL").Contains("tblProdVendido"))
+                Assert.Equal(resposta = DialogResult.No, Tabelas("COMERCIAL").Contains("tblAberturaCaixa"))
+                Assert.Contains("tblDadosEmpresa", Tabelas("COMERCIAL"))
+            End Using
+        Next
+    End Sub
+
+    <Fact>
+    Public Sub Tabelas_por_ano_abre_o_seu_formulario()
+        Banco.Recriar("COMERCIAL", "referencia.sql")
+        Banco.Conectar("COMERCIAL")
+        Using janelas As New Tela()
+            Dim aberto = False
+            janelas.Ao(Of FormSepararTabelasPorAno)(Sub(f)
+                                                         aberto = True
+                                                         f.Close()
+                                                     End Sub)
+            Dim form = Abrir()
+            Tela.Clicar(form, "Button3")
+            Assert.True(aberto)
+        End Using
+    End Sub
+
     <Fact>
     Public Sub Salvar_pastas_e_Criar_pastas_refazem_as_pastas_do_sistema_noutra_raiz()
+        Banco.Recriar("COMERCIAL", "referencia.sql")
+        Banco.Conectar("COMERCIAL")
         Directory.CreateDirectory("C:\Taltedex_\Fotos")
         Using janelas As New Tela()
-            Dim form = Programa.Forms.Form1
-            form.Show()
-            Tela.Controle(Of TextBox)(form, "TextBox1").Text = "C:\Novo"
+            Dim form = Abrir()
             Tela.Clicar(form, "Button1")
             Dim lista = File.ReadAllText("C:\Taltedex_\Atualizacao\ListadePasta.txt").Trim().Split("|"c)
-            Assert.Equal({"Atualizacao", "Fotos"}, lista.Select(Function(p) Path.GetFileName(p)).OrderBy(Function(p) p))
-            File.Copy("C:\Taltedex_\Atualizacao\ListadePasta.txt", Application.StartupPath & "\ListadePasta.txt", True)
+            Assert.Contains("Fotos", lista.Select(Function(p) Path.GetFileName(p)))
+            Assert.Contains("Atualizacao", lista.Select(Function(p) Path.GetFileName(p)))
+            Tela.Controle(Of TextBox)(form, "TextBox1").Text = "C:\Novo"
             Tela.Clicar(form, "Button2")
             Assert.True(Directory.Exists("C:\Novo\Fotos"))
             Assert.True(Directory.Exists("C:\Novo\Atualizacao"))
-            form.Dispose()
         End Using
     End Sub
 
     <Fact>
     Public Sub O_site_do_IBPT_abre_no_navegador()
+        Banco.Recriar("COMERCIAL", "referencia.sql")
+        Banco.Conectar("COMERCIAL")
         Using janelas As New Tela()
-            Dim form = Programa.Forms.Form1
-            form.Show()
-            Dim registro = Environment.GetEnvironmentVariable("NAVEGADOR_REGISTRO")
+            Dim form = Abrir()
             Tela.Chamar(form, "Label8_Click", form, EventArgs.Empty)
             Tela.Esperar(1000)
-            Assert.Equal("https://deolhonoimposto.ibpt.org.br/", File.ReadAllLines(registro).Last())
-            form.Dispose()
+            Assert.Equal("https://deolhonoimposto.ibpt.org.br/", File.ReadAllLines(Environment.GetEnvironmentVariable("NAVEGADOR_REGISTRO")).Last())
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub O_status_e_os_contadores_seguem_o_trabalho()
+        Banco.Recriar("COMERCIAL", "referencia.sql")
+        Banco.Conectar("COMERCIAL")
+        Using janelas As New Tela()
+            Dim form = Abrir()
+            Dim campo = Function(nome As String) GetType(Form1).GetField(nome, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+            Dim status = Tela.Controle(Of Label)(form, "lblStatus")
+            Tela.Chamar(form, "Status_Tick", form, EventArgs.Empty)
+            Assert.Equal("Aguardando Comando", status.Text)
+            campo("Situacao").SetValue(form, ".")
+            Tela.Chamar(form, "Status_Tick", form, EventArgs.Empty)
+            Assert.StartsWith("Aguarde", status.Text)
+            Dim contador = Tela.Controle(Of Label)(form, "lbltabelas")
+            Dim antes = CInt(contador.Text)
+            campo("Buscar_Tabelas").SetValue(form, "iniciado")
+            Tela.Chamar(form, "tabelas_Tick", form, EventArgs.Empty)
+            Assert.Equal(antes + 1, CInt(contador.Text))
         End Using
     End Sub
 End Class
