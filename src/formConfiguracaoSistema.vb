@@ -51,12 +51,19 @@ Public Class formConfiguracaoSistema
                                          "database = " & Banco_Dados.database & "; " & _
                                          "uid = " & Banco_Dados.uid & "; " & _
                                          "pwd = " & Banco_Dados.pwd & "")
-            ' One parameter inside IN makes this an exact match on the whole search text, not a
-            ' partial search.
+            ' Atualizar_configuracoes joins several names as A','B; each name is its own parameter
+            ' of the IN list (an exact match), and a single name stays @Pesquisar.
+            Dim nomes() As String = Split(Pesquisar, "','")
+            Dim parametros As String = "@Pesquisar"
+            For n = 1 To nomes.Length - 1
+                parametros &= ", @Pesquisar" & n
+            Next
             Dim cmd As New SqlCommand("SELECT id, Descricao FROM tblConfiguracaoGeral (NOLOCK) 
-            WHERE  Descricao In (@Pesquisar)
+            WHERE  Descricao In (" & parametros & ")
             order by id asc")
-            cmd.Parameters.AddWithValue("@Pesquisar", Pesquisar)
+            For n = 0 To nomes.Length - 1
+                cmd.Parameters.AddWithValue(If(n = 0, "@Pesquisar", "@Pesquisar" & n), nomes(n))
+            Next
             cmd.Connection = con
             Dim ds As New DataSet
             Dim da As New SqlDataAdapter

@@ -42,12 +42,7 @@ Friend NotInheritable Class Tela
         Dim caixa = GetType(MessageBox).GetNestedType("MessageBoxForm", BindingFlags.NonPublic)
         Dim campoTexto = caixa.GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)
         Do Until parar
-            Dim abertas As Form() = {}
-            Try
-                abertas = Application.OpenForms.Cast(Of Form).ToArray()
-            Catch ex As InvalidOperationException
-            End Try
-            For Each f In abertas
+            For Each f In Abertas()
                 If Not f.IsHandleCreated OrElse Not f.Visible Then Continue For
                 SyncLock vistos
                     If Not vistos.Add(f) Then Continue For
@@ -67,7 +62,7 @@ Friend NotInheritable Class Tela
                         ' A form still loading may be showing a message box; it is handed on
                         ' only once that box is answered.
                         f.BeginInvoke(Sub()
-                                          If Application.OpenForms.Cast(Of Form).Any(Function(x) x.GetType() Is caixa) Then
+                                          If Abertas().Any(Function(x) x.GetType() Is caixa) Then
                                               SyncLock vistos
                                                   vistos.Remove(f)
                                               End SyncLock
@@ -81,6 +76,16 @@ Friend NotInheritable Class Tela
             Thread.Sleep(100)
         Loop
     End Sub
+
+    ''' <summary>The open forms; the list may change under another thread while it is read.</summary>
+    Private Shared Function Abertas() As Form()
+        Do
+            Try
+                Return Application.OpenForms.Cast(Of Form).ToArray()
+            Catch ex As InvalidOperationException
+            End Try
+        Loop
+    End Function
 
     ''' <summary>Lets the calling thread's forms handle their messages for a while.</summary>
     Public Shared Sub Esperar(milissegundos As Integer)
@@ -108,7 +113,7 @@ Friend NotInheritable Class Tela
     Public Sub Dispose() Implements IDisposable.Dispose
         parar = True
         vigia.Join()
-        For Each f In Application.OpenForms.Cast(Of Form).ToArray()
+        For Each f In Abertas()
             If f.InvokeRequired Then f.Invoke(Sub() f.Dispose()) Else f.Dispose()
         Next
     End Sub
