@@ -62,6 +62,7 @@ Partial Class Form1
         Me.btnExcluirTemporarias = New System.Windows.Forms.Button()
         Me.Centralizar = New System.Windows.Forms.GroupBox()
         Me.Button3 = New System.Windows.Forms.Button()
+        Me.btnBancoOnline = New System.Windows.Forms.Button()
         Me.lblDadosEmpresa = New System.Windows.Forms.Label()
         Me.btnAtualizarIBPT = New System.Windows.Forms.Button()
         Me.btnLimparVendas = New System.Windows.Forms.Button()
@@ -432,6 +433,7 @@ Partial Class Form1
         '
         Me.Centralizar.AccessibleDescription = "GroupBox1"
         Me.Centralizar.Controls.Add(Me.Button3)
+        Me.Centralizar.Controls.Add(Me.btnBancoOnline)
         Me.Centralizar.Controls.Add(Me.lblDadosEmpresa)
         Me.Centralizar.Controls.Add(Me.btnAtualizarIBPT)
         Me.Centralizar.Controls.Add(Me.btnLimparVendas)
@@ -488,6 +490,17 @@ Partial Class Form1
         Me.Button3.TabIndex = 1257
         Me.Button3.Text = "Tabelas " & Global.Microsoft.VisualBasic.ChrW(13) & Global.Microsoft.VisualBasic.ChrW(10) & "p/ ano"
         Me.Button3.UseVisualStyleBackColor = True
+        '
+        'btnBancoOnline
+        '
+        Me.btnBancoOnline.BackColor = System.Drawing.Color.GreenYellow
+        Me.btnBancoOnline.Location = New System.Drawing.Point(955, 626)
+        Me.btnBancoOnline.Margin = New System.Windows.Forms.Padding(4)
+        Me.btnBancoOnline.Name = "btnBancoOnline"
+        Me.btnBancoOnline.Size = New System.Drawing.Size(200, 28)
+        Me.btnBancoOnline.TabIndex = 1258
+        Me.btnBancoOnline.Text = "Banco Online"
+        Me.btnBancoOnline.UseVisualStyleBackColor = False
         '
         'lblDadosEmpresa
         '
@@ -679,4 +692,5 @@ Partial Class Form1
     Friend WithEvents btnAtualizarIBPT As System.Windows.Forms.Button
     Friend WithEvents lblDadosEmpresa As System.Windows.Forms.Label
     Friend WithEvents Button3 As Button
+    Friend WithEvents btnBancoOnline As Button
 End Class

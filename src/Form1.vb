@@ -2180,6 +2180,14 @@ DROP TABLE tblCheque
         End Try
     End Sub
 
+    Private Sub btnBancoOnline_Click(sender As Object, e As EventArgs) Handles btnBancoOnline.Click
+        Try
+            FormBancoOnline.ShowDialog()
+        Catch ex As Exception
+
+        End Try
+    End Sub
+
     Private Sub lstBanco_Dados_SelectedIndexChanged(sender As Object, e As EventArgs) Handles lstBanco_Dados.SelectedIndexChanged
 
     End Sub

@@ -90,7 +90,7 @@ Public Class FormAtualizadorInicialTests
             Dim manutencaoAberta = False
             janelas.Ao(Of Form1)(Sub(f)
                                      manutencaoAberta = True
-                                     f.Close()
+                                     Tela.Clicar(f, "btnSair")
                                  End Sub)
             Tela.Clicar(form, "Button2")
             Assert.Equal("Usuario ou Senha esta errado!", janelas.Mensagens.First())
@@ -110,7 +110,7 @@ Public Class FormAtualizadorInicialTests
                 Dim manutencaoAberta = False
                 janelas.Ao(Of Form1)(Sub(f)
                                          manutencaoAberta = True
-                                         f.Close()
+                                         Tela.Clicar(f, "btnSair")
                                      End Sub)
                 Tela.Clicar(form, "Button2")
                 Assert.False(manutencaoAberta)

@@ -114,7 +114,7 @@ Friend NotInheritable Class Tela
         parar = True
         vigia.Join()
         For Each f In Abertas()
-            If f.InvokeRequired Then f.Invoke(Sub() f.Dispose()) Else f.Dispose()
+            If f.InvokeRequired AndAlso f.IsHandleCreated Then f.Invoke(Sub() f.Dispose()) Else f.Dispose()
         Next
     End Sub
 End Class
