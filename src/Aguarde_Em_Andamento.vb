@@ -7,6 +7,8 @@ Module Aguarde_Em_Andamento
         ' Only one wait form at a time; if one is already open, nothing happens.
         If Application.OpenForms().OfType(Of FormAguarde).Count > 0 Then
         Else
+            ' Reset here, before the thread starts, so a Finalizar_espera that comes first is kept.
+            Fechar_Form_Aguarde = ""
             Esperar = New Thread(AddressOf Abrir_Tela_Espera)
             ' As a background thread it does not keep the process alive on exit.
             Esperar.IsBackground = True
@@ -14,7 +16,6 @@ Module Aguarde_Em_Andamento
         End If
     End Sub
     Public Sub Abrir_Tela_Espera()
-        Fechar_Form_Aguarde = ""
         ' ShowDialog on this separate thread gives the wait form its own message loop while the
         ' caller keeps working.
         FormAguarde.ShowDialog()

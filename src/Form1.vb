@@ -1826,6 +1826,7 @@ insert into tblSoftwereHouse (RasaoSocial, NomeFantasia,
     End Sub
 
     Private Sub Sair()
+        Me.Close()
         Me.Dispose()
     End Sub
 

@@ -6,6 +6,7 @@ Public Class FormAguarde
     End Sub
 
     Public Sub sair()
+        Close()
         Dispose()
     End Sub
 

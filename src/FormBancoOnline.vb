@@ -34,9 +34,10 @@ Public Class FormBancoOnline
     End Sub
 
     ''' <summary>
-    ''' Disposes the form directly instead of calling Close.
+    ''' Closes, so the form that opened this dialog is enabled again, then disposes the form.
     ''' </summary>
     Public Sub Sair()
+        MyBase.Close()
         MyBase.Dispose()
     End Sub
 

@@ -79,6 +79,7 @@ Public Class FormDefinicao
     End Sub
 
     Sub Sair()
+        Me.Close()
         Me.Dispose()
     End Sub
 

@@ -10,6 +10,7 @@ Public Class Loguin
     End Sub
 
     Sub sair()
+        MyBase.Close()
         MyBase.Dispose()
 
     End Sub

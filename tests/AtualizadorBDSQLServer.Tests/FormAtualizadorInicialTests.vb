@@ -96,6 +96,8 @@ Public Class FormAtualizadorInicialTests
             Assert.Equal("Usuario ou Senha esta errado!", janelas.Mensagens.First())
             Assert.Equal({"", ""}, campos)
             Assert.True(manutencaoAberta)
+            Tela.EsperarAguarde()
+            Assert.True(form.Enabled)
         End Using
     End Sub
 
@@ -123,15 +125,14 @@ Public Class FormAtualizadorInicialTests
     Public Sub Sair_fecha_o_programa_e_a_tela_de_espera_se_fecha_sozinha()
         Using janelas As New Tela()
             Dim form = Abrir(janelas)
-            Do While Application.OpenForms.OfType(Of FormAguarde).Any()
-                Tela.Esperar(200)
-            Loop
+            Tela.EsperarAguarde()
             Aguarde_Em_Andamento.Iniciar_Espera()
             Tela.Esperar(1500)
             Assert.True(Application.OpenForms.OfType(Of FormAguarde).Any())
             Aguarde_Em_Andamento.Finalizar_espera()
-            Tela.Esperar(2500)
+            Tela.EsperarAguarde()
             Assert.False(Application.OpenForms.OfType(Of FormAguarde).Any())
+            Assert.True(form.Enabled)
             Tela.Clicar(form, "btnSair")
             Assert.True(form.IsDisposed)
         End Using

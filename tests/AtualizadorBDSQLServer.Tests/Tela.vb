@@ -96,6 +96,14 @@ Friend NotInheritable Class Tela
         Loop
     End Sub
 
+    ''' <summary>Waits, at most ten seconds, until no wait screen is open.</summary>
+    Public Shared Sub EsperarAguarde()
+        Dim fim = Now.AddSeconds(10)
+        Do While Now < fim AndAlso Abertas().OfType(Of FormAguarde).Any()
+            Esperar(200)
+        Loop
+    End Sub
+
     Public Shared Function Controle(Of T As Control)(tela As Control, nome As String) As T
         Return DirectCast(tela.Controls.Find(nome, True).Single(), T)
     End Function
