@@ -32,16 +32,17 @@ Friend Module Banco
         End Using
     End Sub
 
-    ''' <summary>Makes the database anew, empty or from a script (a file under Dados\ or SQL text).</summary>
-    Public Sub Recriar(banco As String, Optional script As String = Nothing)
+    ''' <summary>Makes the database anew, empty or from scripts (files under Dados\ or SQL text), in order.</summary>
+    Public Sub Recriar(banco As String, ParamArray scripts As String())
         If CInt(Valor("master", "SELECT COUNT(*) FROM sys.databases WHERE name = '" & banco & "'")) > 0 Then
             Executar("master", "DROP DATABASE " & banco)
         End If
         Executar("master", "CREATE DATABASE " & banco)
         SqlConnection.ClearAllPools()
-        If script Is Nothing Then Return
-        Dim arquivo = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Dados", script)
-        Executar(banco, If(File.Exists(arquivo), File.ReadAllText(arquivo), script))
+        For Each script In scripts
+            Dim arquivo = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Dados", script)
+            Executar(banco, If(File.Exists(arquivo), File.ReadAllText(arquivo), script))
+        Next
     End Sub
 
     ''' <summary>Saves the connection to the database as the start form does.</summary>

@@ -12,7 +12,7 @@ Public Class Form1Tests
         Banco.Recriar("COMERCIAL")
         Banco.Recriar("REFERENCIA", "referencia.sql")
         Pastas.Exportar("REFERENCIA")
-        Banco.Recriar("COMERCIAL", "comercial.sql")
+        Banco.Recriar("COMERCIAL", "referencia.sql", "comercial.sql")
         Banco.Conectar("COMERCIAL")
     End Sub
 

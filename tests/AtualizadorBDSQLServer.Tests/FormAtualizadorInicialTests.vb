@@ -147,7 +147,7 @@ Public Class AtualizarTests
         Banco.Recriar("COMERCIAL")
         Banco.Recriar("REFERENCIA", "referencia.sql")
         Pastas.Exportar("REFERENCIA")
-        Banco.Recriar("COMERCIAL", "comercial.sql")
+        Banco.Recriar("COMERCIAL", "referencia.sql", "comercial.sql")
         Directory.CreateDirectory(Pastas.Atualizacao & "\Incluir_Configuracoes")
         File.WriteAllText(Pastas.Atualizacao & "\Incluir_Configuracoes\UsarBalanca.txt", "UsarBalanca" & vbLf & "Nao" & vbLf & "Usa balanca no caixa")
         Pastas.CopiarImportar()
