@@ -186,7 +186,10 @@ CREATE TABLE tblSobra(id int)")
             Dim lista = File.ReadAllText("C:\Taltedex_\Atualizacao\ListadePasta.txt").Trim().Split("|"c)
             Assert.Contains("Fotos", lista.Select(Function(p) Path.GetFileName(p)))
             Assert.Contains("Atualizacao", lista.Select(Function(p) Path.GetFileName(p)))
-            Tela.Controle(Of TextBox)(form, "TextBox1").Text = "C:\Novo"
+            janelas.Ao(GetType(CommonDialog).GetNestedType("DialogForm", Reflection.BindingFlags.NonPublic), Sub(d) d.DialogResult = DialogResult.OK)
+            form.FolderBrowserDialog1.SelectedPath = "C:\Novo"
+            Tela.Clicar(form, "PictureBox1")
+            Assert.Equal("C:\Novo", Tela.Controle(Of TextBox)(form, "TextBox1").Text)
             Tela.Clicar(form, "Button2")
             Assert.True(Directory.Exists("C:\Novo\Fotos"))
             Assert.True(Directory.Exists("C:\Novo\Atualizacao"))

@@ -25,8 +25,13 @@ Friend NotInheritable Class Tela
     End Sub
 
     Public Sub Ao(Of T As Form)(acao As Action(Of T))
+        Ao(GetType(T), Sub(f) acao(DirectCast(f, T)))
+    End Sub
+
+    ''' <summary>For a window whose class the program cannot name, such as a common dialog's.</summary>
+    Public Sub Ao(tipo As Type, acao As Action(Of Form))
         SyncLock acoes
-            acoes(GetType(T)) = Sub(f) acao(DirectCast(f, T))
+            acoes(tipo) = acao
         End SyncLock
     End Sub
 
