@@ -4,7 +4,7 @@ Imports System.Net.Sockets
 
 Public Class Sessao
 
-    Private Const COLACAO As String = "0904D00034" ' SQL_Latin1_General_CP1_CI_AS
+    Friend Const COLACAO As String = "0904D00034" ' SQL_Latin1_General_CP1_CI_AS
     Private ReadOnly cliente As TcpClient
     Private ReadOnly fluxo As NetworkStream
     Private tamanhoPacote As Integer = 4096
@@ -363,7 +363,7 @@ Public Class Escritor
                 Case "l"c : Byte1(&H26) : Byte1(8)
                 Case "f"c : Byte1(&H6D) : Byte1(8)
                 Case "b"c : Byte1(&HA5) : UInt16(&HFFFF)
-                Case Else : Byte1(&HE7) : UInt16(&HFFFF) : Bytes(Convert.FromHexString("0904D00034"))
+                Case Else : Byte1(&HE7) : UInt16(&HFFFF) : Bytes(Convert.FromHexString(Sessao.COLACAO))
             End Select
             BVarchar(r.Colunas(c))
         Next

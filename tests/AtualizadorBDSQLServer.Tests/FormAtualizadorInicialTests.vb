@@ -2,7 +2,7 @@
 
 Public Class FormAtualizadorInicialTests
 
-    Private Shared Function Abrir(janelas As Tela) As FormAtualizadorInicial
+    Private Shared Function Abrir() As FormAtualizadorInicial
         Dim form = Programa.Forms.FormAtualizadorInicial
         form.Show()
         Tela.Esperar(300)
@@ -16,7 +16,7 @@ Public Class FormAtualizadorInicialTests
         Banco.Conectar("COMERCIAL")
         File.WriteAllText(Application.StartupPath & "\ListadePasta.txt", "C:\Taltedex_\Fotos|C:\Taltedex_\Xml" & vbLf)
         Using janelas As New Tela()
-            Dim form = Abrir(janelas)
+            Dim form = Abrir()
             Assert.Empty(janelas.Mensagens)
             For Each pasta In {"C:\Taltedex_\Atualizacao", Application.StartupPath & "\Backup", "C:\Taltedex_\Fotos", "C:\Taltedex_\Xml"}
                 Assert.True(Directory.Exists(pasta), pasta)
@@ -34,7 +34,7 @@ Public Class FormAtualizadorInicialTests
     <Fact>
     Public Sub Senha_errada_mostra_a_mensagem_do_programa()
         Using janelas As New Tela()
-            Dim form = Abrir(janelas)
+            Dim form = Abrir()
             janelas.Mensagens.Clear()
             Tela.Controle(Of TextBox)(form, "txtSenhaBanco").Text = "senha errada"
             Tela.Chamar(form, "CarregarBancosEncontrados")
@@ -49,7 +49,7 @@ Public Class FormAtualizadorInicialTests
         Banco.Executar("OUTRO", "UPDATE tblDadosEmpresa SET RasaoSocial = 'OUTRA LTDA'")
         Banco.Conectar("COMERCIAL")
         Using janelas As New Tela()
-            Dim form = Abrir(janelas)
+            Dim form = Abrir()
             Tela.Controle(Of ComboBox)(form, "txtNomeBancoDados").SelectedItem = "OUTRO"
             Assert.Equal("OUTRO", Atualizador_BD_SQL_Server.My.MySettings.Default.Nome_Banco)
             Assert.StartsWith("Razão Social: OUTRA LTDA", Tela.Controle(Of Label)(form, "lblDadosEmpresa").Text)
@@ -59,7 +59,7 @@ Public Class FormAtualizadorInicialTests
     <Fact>
     Public Sub Atualizar_sem_banco_pede_o_banco_de_dados()
         Using janelas As New Tela()
-            Dim form = Abrir(janelas)
+            Dim form = Abrir()
             janelas.Mensagens.Clear()
             Tela.Controle(Of ComboBox)(form, "txtNomeBancoDados").Text = ""
             Tela.Clicar(form, "Button1")
@@ -72,7 +72,7 @@ Public Class FormAtualizadorInicialTests
         Banco.Recriar("COMERCIAL", "referencia.sql")
         Banco.Conectar("COMERCIAL")
         Using janelas As New Tela()
-            Dim form = Abrir(janelas)
+            Dim form = Abrir()
             janelas.Mensagens.Clear()
             Dim campos As String() = Nothing
             Dim tentativas = 0
@@ -107,7 +107,7 @@ Public Class FormAtualizadorInicialTests
                 Sub(l) Tela.Chamar(l, "Loguin_KeyDown", l, New KeyEventArgs(Keys.Escape)),
                 Sub(l) Tela.Clicar(l, "btnCancelar")}
             Using janelas As New Tela()
-                Dim form = Abrir(janelas)
+                Dim form = Abrir()
                 janelas.Ao(Of Loguin)(fechar)
                 Dim manutencaoAberta = False
                 janelas.Ao(Of Form1)(Sub(f)
@@ -124,7 +124,7 @@ Public Class FormAtualizadorInicialTests
     <Fact>
     Public Sub Sair_fecha_o_programa_e_a_tela_de_espera_se_fecha_sozinha()
         Using janelas As New Tela()
-            Dim form = Abrir(janelas)
+            Dim form = Abrir()
             Tela.EsperarAguarde()
             Aguarde_Em_Andamento.Iniciar_Espera()
             Tela.Esperar(1500)
