@@ -127,7 +127,9 @@ Friend NotInheritable Class Tela
         parar = True
         vigia.Join()
         For Each f In Abertas()
-            If f.InvokeRequired AndAlso f.IsHandleCreated Then f.Invoke(Sub() f.Dispose()) Else f.Dispose()
+            ' A form of another thread is handed to that thread without waiting, since the thread
+            ' may have stopped handling messages.
+            If f.InvokeRequired AndAlso f.IsHandleCreated Then f.BeginInvoke(Sub() f.Dispose()) Else f.Dispose()
         Next
     End Sub
 End Class
