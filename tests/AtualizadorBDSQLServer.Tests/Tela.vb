@@ -101,9 +101,9 @@ Friend NotInheritable Class Tela
         Loop
     End Sub
 
-    ''' <summary>Waits, at most ten seconds, until no wait screen is open.</summary>
-    Public Shared Sub EsperarAguarde()
-        Dim fim = Now.AddSeconds(10)
+    ''' <summary>Waits, at most the given seconds, until no wait screen is open.</summary>
+    Public Shared Sub EsperarAguarde(Optional segundos As Integer = 10)
+        Dim fim = Now.AddSeconds(segundos)
         Do While Now < fim AndAlso Abertas().OfType(Of FormAguarde).Any()
             Esperar(200)
         Loop
@@ -130,6 +130,14 @@ Friend NotInheritable Class Tela
             ' A form of another thread is handed to that thread without waiting, since the thread
             ' may have stopped handling messages.
             If f.InvokeRequired AndAlso f.IsHandleCreated Then f.BeginInvoke(Sub() f.Dispose()) Else f.Dispose()
+        Next
+        EsperarAguarde(2)
+        ' A wait screen still listed belongs to a thread that ended on an error (Mono's X11 driver
+        ' can race between that thread and the form's); it is taken off the list of open forms,
+        ' or the program would never open another one.
+        Dim lista = DirectCast(GetType(ReadOnlyCollectionBase).GetField("_list", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(Application.OpenForms), ArrayList)
+        For Each f In Abertas().OfType(Of FormAguarde)()
+            lista.Remove(f)
         Next
     End Sub
 End Class
