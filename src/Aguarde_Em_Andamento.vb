@@ -1,24 +1,22 @@
 Imports System.Threading
 Module Aguarde_Em_Andamento
-    Dim Esperar As Thread
     Dim Sair_Tela As Thread
     Public Fechar_Form_Aguarde As String
     Public Sub Iniciar_Espera()
         ' Only one wait form at a time; if one is already open, nothing happens.
         If Application.OpenForms().OfType(Of FormAguarde).Count > 0 Then
         Else
-            ' Reset here, before the thread starts, so a Finalizar_espera that comes first is kept.
+            ' Reset here, before the form opens, so a Finalizar_espera that comes first is kept.
             Fechar_Form_Aguarde = ""
-            Esperar = New Thread(AddressOf Abrir_Tela_Espera)
-            ' As a background thread it does not keep the process alive on exit.
-            Esperar.IsBackground = True
-            Esperar.Start()
+            Abrir_Tela_Espera()
         End If
     End Sub
     Public Sub Abrir_Tela_Espera()
-        ' ShowDialog on this separate thread gives the wait form its own message loop while the
-        ' caller keeps working.
-        FormAguarde.ShowDialog()
+        ' Shown without a modal loop on the caller's own thread: it disables no other window, is
+        ' painted here before the caller's work, and its timer closes it once the caller's thread
+        ' handles messages again.
+        FormAguarde.Show()
+        Application.DoEvents()
     End Sub
     Public Sub sair_Tela_Aguardando()
         ' Only sets the flag; nothing here closes the form directly.

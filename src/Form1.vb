@@ -1811,7 +1811,8 @@ insert into tblSoftwereHouse (RasaoSocial, NomeFantasia,
 
 
             Dim Descubrir_se_achou_registro As Integer = 0
-            Dim foundItems As ListViewItem = lstPasta.FindItemWithText(StrNome, True, 0, True)
+            ' Mono's FindItemWithText throws on an empty list, where .NET finds nothing.
+            Dim foundItems As ListViewItem = If(lstPasta.Items.Count = 0, Nothing, lstPasta.FindItemWithText(StrNome, True, 0, True))
             If foundItems Is Nothing Then
                 MsgBox("Não achou a tabela " & StrNome & "")
             Else

@@ -22,7 +22,7 @@ INSERT INTO tblConfiguracaoGeral (Descricao, Definicao, Obs) VALUES ('UsarTef', 
             Dim lista = Tela.Controle(Of ListView)(form, "lstConfiguracao")
             Assert.Equal({"UsarBalanca", "UsarTef"}, lista.Items.Cast(Of ListViewItem).Select(Function(i) i.SubItems(1).Text))
             lista.Items(1).Selected = True
-            Tela.Chamar(form, "lstConfiguracao_KeyDown", lista, New KeyEventArgs(Keys.Enter))
+            Tela.Usar(lista, "OnKeyDown", New KeyEventArgs(Keys.Enter))
             Assert.Equal("UsarTef", Tela.Controle(Of TextBox)(form, "txtDescricao").Text)
             Assert.Equal("Tef", Tela.Controle(Of TextBox)(form, "txtObs").Text)
             Tela.Controle(Of TextBox)(form, "txtDefinicao").Text = "Sim"

@@ -31,7 +31,7 @@ Public Class Form1Tests
             Dim bancos = Tela.Controle(Of ComboBox)(form, "txtNomeBancoDados")
             Assert.Contains("COMERCIAL", bancos.Items.Cast(Of String))
             bancos.Items.Clear()
-            Tela.Chamar(form, "txtServidor_DoubleClick", form, EventArgs.Empty)
+            Tela.Usar(Tela.Controle(Of Control)(form, "txtServidor"), "OnDoubleClick", EventArgs.Empty)
             Assert.Contains("REFERENCIA", bancos.Items.Cast(Of String))
             janelas.Mensagens.Clear()
             Tela.Clicar(form, "btnAtualizar")
@@ -130,17 +130,20 @@ INSERT INTO tblAberturaCaixa (NumeroPcTerminal, QtdVendas) VALUES ('PC2', 5)")
 
     <Fact>
     Public Sub Verificar_tabelas_nomeia_as_tabelas_que_nao_estao_na_lista()
-        Pastas.Limpar()
-        File.WriteAllText(Pastas.Atualizacao & "\Tabelas_Banco_Dados.txt", "tblDadosEmpresa" & vbLf)
         Banco.Recriar("COMERCIAL", "CREATE TABLE tblDadosEmpresa(id int, CodigoEmpresa nvarchar(10))
 CREATE TABLE tblSobra(id int)")
         Banco.Conectar("COMERCIAL")
-        Using janelas As New Tela()
-            Dim form = Abrir()
-            janelas.Mensagens.Clear()
-            Tela.Clicar(form, "btnVerificarTabelas")
-            Assert.Equal("Não achou a tabela tblSobra", janelas.Texto)
-        End Using
+        ' With a list of the folder's tables, and with none yet (no Tabelas_Banco_Dados.txt).
+        For Each caso In {("tblDadosEmpresa" & vbLf, "Não achou a tabela tblSobra"), (Nothing, "Não achou a tabela tblDadosEmpresa" & vbLf & "Não achou a tabela tblSobra")}
+            Pastas.Limpar()
+            If caso.Item1 IsNot Nothing Then File.WriteAllText(Pastas.Atualizacao & "\Tabelas_Banco_Dados.txt", caso.Item1)
+            Using janelas As New Tela()
+                Dim form = Abrir()
+                janelas.Mensagens.Clear()
+                Tela.Clicar(form, "btnVerificarTabelas")
+                Assert.Equal(caso.Item2, janelas.Texto)
+            End Using
+        Next
     End Sub
 
     <Fact>
@@ -202,7 +205,7 @@ CREATE TABLE tblSobra(id int)")
         Banco.Conectar("COMERCIAL")
         Using janelas As New Tela()
             Dim form = Abrir()
-            Tela.Chamar(form, "Label8_Click", form, EventArgs.Empty)
+            Tela.Clicar(form, "lblSiteImpostoIBPT")
             Tela.Esperar(1000)
             Assert.Equal("https://deolhonoimposto.ibpt.org.br/", File.ReadAllLines(Environment.GetEnvironmentVariable("NAVEGADOR_REGISTRO")).Last())
         End Using

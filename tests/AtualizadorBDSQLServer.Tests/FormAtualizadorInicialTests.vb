@@ -57,13 +57,45 @@ Public Class FormAtualizadorInicialTests
     End Sub
 
     <Fact>
-    Public Sub Atualizar_sem_banco_pede_o_banco_de_dados()
+    Public Sub Depois_de_cada_caixa_e_da_tela_de_espera_a_janela_volta_a_aceitar_cliques()
+        Pastas.Limpar()
+        Banco.Recriar("COMERCIAL", "referencia.sql")
+        Pastas.Exportar("COMERCIAL")
+        Banco.Executar("COMERCIAL", "CREATE TABLE tblSobra(id int)")
+        Banco.Conectar("COMERCIAL")
         Using janelas As New Tela()
             Dim form = Abrir()
-            janelas.Mensagens.Clear()
-            Tela.Controle(Of ComboBox)(form, "txtNomeBancoDados").Text = ""
-            Tela.Clicar(form, "Button1")
-            Assert.Equal("É necessário informar Banco de Dados!", janelas.Texto)
+            Dim atualizar = Tela.Controle(Of Control)(form, "Button1")
+            ' An empty field, then twice on an up-to-date database.
+            For Each usuario In {"", "sa", "sa"}
+                janelas.Mensagens.Clear()
+                Tela.Controle(Of TextBox)(form, "txtUsuarioBanco").Text = usuario
+                Tela.Clicar(form, "Button1")
+                Tela.EsperarAguarde()
+                Assert.StartsWith(If(usuario = "", "É necessário informar Banco de Dados!", "Configurações verificadas com sucesso!"), janelas.Mensagens.Last())
+                Assert.Null(Tela.Bloqueio(atualizar))
+            Next
+            ' The maintenance form through Acesso: "verificar tabelas" there, then its Sair.
+            Dim depoisDaCaixa As String = "não aberta"
+            janelas.Ao(Of Loguin)(Sub(l)
+                                      Tela.Controle(Of TextBox)(l, "txtNome").Text = "suporte"
+                                      Tela.Controle(Of TextBox)(l, "txtSenha").Text = "<SENHA_DE_ACESSO>"
+                                      Tela.Clicar(l, "btnEntrar")
+                                  End Sub)
+            janelas.Ao(Of Form1)(Sub(f)
+                                     Tela.EsperarAguarde()
+                                     janelas.Mensagens.Clear()
+                                     Tela.Clicar(f, "btnVerificarTabelas")
+                                     Tela.EsperarAguarde()
+                                     Assert.Equal("Não achou a tabela tblSobra", janelas.Texto)
+                                     Assert.Empty(Application.OpenForms.OfType(Of FormAguarde))
+                                     depoisDaCaixa = Tela.Bloqueio(Tela.Controle(Of Control)(f, "btnVerificarTabelas"))
+                                     Tela.Clicar(f, "btnSair")
+                                 End Sub)
+            Tela.Clicar(form, "Button2")
+            Tela.EsperarAguarde()
+            Assert.Null(depoisDaCaixa)
+            Assert.Null(Tela.Bloqueio(Tela.Controle(Of Control)(form, "Button2")))
         End Using
     End Sub
 
@@ -104,7 +136,7 @@ Public Class FormAtualizadorInicialTests
     <Fact>
     Public Sub Esc_e_Cancelar_fecham_o_acesso_sem_abrir_a_manutencao()
         For Each fechar As Action(Of Loguin) In {
-                Sub(l) Tela.Chamar(l, "Loguin_KeyDown", l, New KeyEventArgs(Keys.Escape)),
+                Sub(l) Tela.Usar(l, "OnKeyDown", New KeyEventArgs(Keys.Escape)),
                 Sub(l) Tela.Clicar(l, "btnCancelar")}
             Using janelas As New Tela()
                 Dim form = Abrir()
@@ -148,7 +180,6 @@ Public Class AtualizarTests
         Banco.Recriar("REFERENCIA", "referencia.sql")
         Pastas.Exportar("REFERENCIA")
         Banco.Recriar("COMERCIAL", "referencia.sql", "comercial.sql")
-        Directory.CreateDirectory(Pastas.Atualizacao & "\Incluir_Configuracoes")
         File.WriteAllText(Pastas.Atualizacao & "\Incluir_Configuracoes\UsarBalanca.txt", "UsarBalanca" & vbLf & "Nao" & vbLf & "Usa balanca no caixa")
         Pastas.CopiarImportar()
         Banco.Conectar("COMERCIAL")

@@ -6,13 +6,20 @@ Friend Module Pastas
 
     Public Const Atualizacao As String = "C:\Taltedex_\Atualizacao"
 
-    ''' <summary>Empties what the update folder holds besides the program itself.</summary>
+    ''' <summary>
+    ''' Empties what the update folder holds besides the program itself. The folders that an
+    ''' installation holds (laid out by stubs/ambiente) stay; the start form makes Backup.
+    ''' </summary>
     Public Sub Limpar()
-        For Each pasta In {"Tabelas_a_Criar", "Colunas_das_Tabelas", "Incluir_Configuracoes", "Incluir_ConfiguracoesAcai", "Backup", "NovoBancoDados", "Importar"}
+        For Each pasta In {"Colunas_das_Tabelas", "Incluir_ConfiguracoesAcai", "Backup", "NovoBancoDados"}
             If Directory.Exists(Atualizacao & "\" & pasta) Then Directory.Delete(Atualizacao & "\" & pasta, True)
         Next
+        For Each pasta In {"Tabelas_a_Criar", "Incluir_Configuracoes", "Importar"}
+            For Each arquivo In Directory.GetFiles(Atualizacao & "\" & pasta, "*", SearchOption.AllDirectories)
+                File.Delete(arquivo)
+            Next
+        Next
         File.Delete(Atualizacao & "\Tabelas_Banco_Dados.txt")
-        Directory.CreateDirectory(Atualizacao & "\Tabelas_a_Criar")
         Directory.CreateDirectory(Atualizacao & "\Backup")
     End Sub
 
@@ -32,7 +39,6 @@ Friend Module Pastas
         Dim origem = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Dados", "Importar")
         For Each arquivo In Directory.GetFiles(origem, "*.csv", SearchOption.AllDirectories)
             Dim destino = Application.StartupPath & "\Importar\" & Path.GetFileName(Path.GetDirectoryName(arquivo))
-            Directory.CreateDirectory(destino)
             File.Copy(arquivo, destino & "\" & Path.GetFileName(arquivo), True)
         Next
     End Sub

@@ -2,9 +2,10 @@ Imports System.Reflection
 Imports System.Threading
 
 ''' <summary>
-''' Watches the program's open forms while a test drives it, so that no modal window hangs a run:
-''' each message box is read, kept in Mensagens and answered (Respostas, else OK); a dialog of a
-''' type given to Ao is handed to that action on its own thread.
+''' Uses the program's open forms as a user does while a test drives it, so that no modal window
+''' hangs a run: each message box is read, kept in Mensagens and answered (Respostas, else OK) once
+''' it can be answered; a dialog of a type given to Ao is handed to that action on its own thread.
+''' A click goes only to what a user could click; anything else fails the test.
 ''' </summary>
 Friend NotInheritable Class Tela
     Implements IDisposable
@@ -13,8 +14,10 @@ Friend NotInheritable Class Tela
     Public ReadOnly Respostas As New Queue(Of DialogResult)
     Private ReadOnly acoes As New Dictionary(Of Type, Action(Of Form))
     Private ReadOnly vistos As New HashSet(Of Form)
+    Private ReadOnly falhas As New List(Of String)
     Private ReadOnly vigia As Thread
     Private parar As Boolean
+    Private Shared ReadOnly caixa As Type = GetType(MessageBox).GetNestedType("MessageBoxForm", BindingFlags.NonPublic)
 
     Public Sub New(ParamArray respostas As DialogResult())
         For Each r In respostas
@@ -44,18 +47,31 @@ Friend NotInheritable Class Tela
     End Property
 
     Private Sub Vigiar()
-        Dim caixa = GetType(MessageBox).GetNestedType("MessageBoxForm", BindingFlags.NonPublic)
         Dim campoTexto = caixa.GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)
+        Dim desabilitadas As New Dictionary(Of Form, Date)
         Do Until parar
             For Each f In Abertas()
                 If Not f.IsHandleCreated OrElse Not f.Visible Then Continue For
                 SyncLock vistos
-                    If Not vistos.Add(f) Then Continue For
+                    If vistos.Contains(f) Then Continue For
                 End SyncLock
                 Dim acao As Action(Of Form) = Nothing
                 If f.GetType() Is caixa Then
+                    Dim texto = CStr(campoTexto.GetValue(f))
+                    If Not f.Enabled Then
+                        ' A box that a user cannot answer fails the test; after a while it is
+                        ' answered all the same, so that the run goes on.
+                        If Not desabilitadas.ContainsKey(f) Then desabilitadas(f) = Now
+                        If Now < desabilitadas(f).AddSeconds(5) Then Continue For
+                        SyncLock falhas
+                            falhas.Add("A caixa """ & texto & """ está desabilitada: não pode ser respondida.")
+                        End SyncLock
+                    End If
+                    SyncLock vistos
+                        vistos.Add(f)
+                    End SyncLock
                     SyncLock Mensagens
-                        Mensagens.Add(CStr(campoTexto.GetValue(f)))
+                        Mensagens.Add(texto)
                     End SyncLock
                     Dim resposta = If(Respostas.Count > 0, Respostas.Dequeue(), DialogResult.OK)
                     f.BeginInvoke(Sub() f.DialogResult = resposta)
@@ -64,6 +80,9 @@ Friend NotInheritable Class Tela
                         acoes.TryGetValue(f.GetType(), acao)
                     End SyncLock
                     If acao IsNot Nothing Then
+                        SyncLock vistos
+                            vistos.Add(f)
+                        End SyncLock
                         ' A form still loading may be showing a message box; it is handed on
                         ' only once that box is answered.
                         f.BeginInvoke(Sub()
@@ -72,7 +91,16 @@ Friend NotInheritable Class Tela
                                                   vistos.Remove(f)
                                               End SyncLock
                                           Else
-                                              acao(f)
+                                              ' A failing action closes its dialog, so that the
+                                              ' test goes on to fail at Dispose.
+                                              Try
+                                                  acao(f)
+                                              Catch ex As Exception
+                                                  SyncLock falhas
+                                                      falhas.Add(ex.ToString())
+                                                  End SyncLock
+                                                  f.Close()
+                                              End Try
                                           End If
                                       End Sub)
                     End If
@@ -113,31 +141,45 @@ Friend NotInheritable Class Tela
         Return DirectCast(tela.Controls.Find(nome, True).Single(), T)
     End Function
 
-    ''' <summary>Clicks a button as the user does, whether or not the window is on top.</summary>
+    ''' <summary>Clicks a control as a user does.</summary>
     Public Shared Sub Clicar(tela As Control, nome As String)
-        Chamar(Controle(Of Control)(tela, nome), "OnClick", EventArgs.Empty)
+        Usar(Controle(Of Control)(tela, nome), "OnClick", EventArgs.Empty)
     End Sub
+
+    ''' <summary>
+    ''' Raises a control's event through its On... method, as the user's mouse or keyboard does;
+    ''' fails the test when a user could not reach that control now.
+    ''' </summary>
+    Public Shared Sub Usar(alvo As Control, metodo As String, ParamArray argumentos As Object())
+        Dim motivo = Bloqueio(alvo)
+        If motivo IsNot Nothing Then Throw New Xunit.Sdk.XunitException(alvo.Name & " não pode ser usado: " & motivo)
+        Chamar(alvo, metodo, argumentos)
+    End Sub
+
+    ''' <summary>Why a user could not click the control now, or Nothing when one could.</summary>
+    Public Shared Function Bloqueio(alvo As Control) As String
+        Dim janela = If(TypeOf alvo Is Form, DirectCast(alvo, Form), alvo.FindForm())
+        If Not alvo.Visible Then Return "não está visível"
+        If Not janela.Enabled Then Return "a janela """ & janela.Text & """ está desabilitada"
+        If Not alvo.Enabled Then Return "está desabilitado"
+        If janela.GetType() IsNot caixa AndAlso Abertas().Any(Function(f) f.GetType() Is caixa AndAlso f.Visible) Then Return "uma caixa de mensagem está aberta"
+        Return Nothing
+    End Function
 
     Public Shared Function Chamar(alvo As Object, metodo As String, ParamArray argumentos As Object()) As Object
         Return alvo.GetType().GetMethod(metodo, BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.Instance).Invoke(alvo, argumentos)
     End Function
 
-    ''' <summary>Stops watching and closes every form still open, so the next test starts anew.</summary>
+    ''' <summary>
+    ''' Stops watching and closes every form still open, so the next test starts anew; a message
+    ''' box that could not be answered, or an action that failed, fails the test.
+    ''' </summary>
     Public Sub Dispose() Implements IDisposable.Dispose
         parar = True
         vigia.Join()
         For Each f In Abertas()
-            ' A form of another thread is handed to that thread without waiting, since the thread
-            ' may have stopped handling messages.
-            If f.InvokeRequired AndAlso f.IsHandleCreated Then f.BeginInvoke(Sub() f.Dispose()) Else f.Dispose()
+            f.Dispose()
         Next
-        EsperarAguarde(2)
-        ' A wait screen still listed belongs to a thread that ended on an error (Mono's X11 driver
-        ' can race between that thread and the form's); it is taken off the list of open forms,
-        ' or the program would never open another one.
-        Dim lista = DirectCast(GetType(ReadOnlyCollectionBase).GetField("_list", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(Application.OpenForms), ArrayList)
-        For Each f In Abertas().OfType(Of FormAguarde)()
-            lista.Remove(f)
-        Next
+        If falhas.Count > 0 Then Throw New Xunit.Sdk.XunitException(String.Join(vbLf, falhas))
     End Sub
 End Class
