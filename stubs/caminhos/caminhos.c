@@ -8,6 +8,7 @@
  * It also stands in for the shell opening a web address: Mono runs an address given to
  * Process.Start as a program, so a program path holding "http://" or "https://" is found and,
  * when run, becomes "xdg-open <address>" (the default browser found on PATH).
+ * As NTFS does, readdir_r hands over each folder's entries in name order, case-insensitive.
  */
 #define _GNU_SOURCE
 #include <dlfcn.h>
@@ -15,6 +16,8 @@
 #include <errno.h>
 #include <fcntl.h>
 #include <limits.h>
+#include <pthread.h>
+#include <stddef.h>
 #include <stdarg.h>
 #include <stdio.h>
 #include <stdlib.h>
@@ -195,4 +198,90 @@ int rename(const char *de, const char *para)
     REAL(int, "rename", const char *, const char *);
     char b1[PATH_MAX], b2[PATH_MAX];
     return real(mapear(de, b1), mapear(para, b2));
+}
+
+/* Mono's System.IO (libmono-native) reads folders with readdir_r: each folder is read whole at
+ * its first call, its entries sorted by name comparing letters as uppercase, as NTFS does, and
+ * handed over in that order; closedir drops them. */
+struct pasta {
+    DIR *d;
+    struct dirent **itens;
+    size_t n, proximo;
+    struct pasta *seguinte;
+};
+static struct pasta *pastas;
+static pthread_mutex_t trava = PTHREAD_MUTEX_INITIALIZER;
+
+static int maiuscula(unsigned char c)
+{
+    return c >= 'a' && c <= 'z' ? c - 'a' + 'A' : c;
+}
+
+static int comparar(const void *a, const void *b)
+{
+    const unsigned char *x = (const unsigned char *)(*(struct dirent *const *)a)->d_name;
+    const unsigned char *y = (const unsigned char *)(*(struct dirent *const *)b)->d_name;
+    while (*x && maiuscula(*x) == maiuscula(*y))
+        x++, y++;
+    return maiuscula(*x) - maiuscula(*y);
+}
+
+static struct pasta **achar(DIR *d)
+{
+    struct pasta **p = &pastas;
+    while (*p && (*p)->d != d)
+        p = &(*p)->seguinte;
+    return p;
+}
+
+static size_t tamanho(const struct dirent *e)
+{
+    return offsetof(struct dirent, d_name) + strlen(e->d_name) + 1;
+}
+
+int readdir_r(DIR *d, struct dirent *entrada, struct dirent **resultado)
+{
+    REAL(struct dirent *, "readdir", DIR *);
+    pthread_mutex_lock(&trava);
+    struct pasta **p = achar(d);
+    if (!*p) {
+        struct pasta *nova = calloc(1, sizeof *nova);
+        size_t capacidade = 0;
+        struct dirent *e;
+        nova->d = d;
+        while ((e = real(d))) {
+            if (nova->n == capacidade) {
+                capacidade = capacidade ? 2 * capacidade : 64;
+                nova->itens = realloc(nova->itens, capacidade * sizeof *nova->itens);
+            }
+            nova->itens[nova->n] = malloc(sizeof(struct dirent));
+            memcpy(nova->itens[nova->n++], e, tamanho(e));
+        }
+        qsort(nova->itens, nova->n, sizeof *nova->itens, comparar);
+        nova->seguinte = pastas;
+        pastas = nova;
+        p = &pastas;
+    }
+    struct dirent *e = (*p)->proximo < (*p)->n ? (*p)->itens[(*p)->proximo++] : NULL;
+    if (e)
+        memcpy(entrada, e, tamanho(e));
+    pthread_mutex_unlock(&trava);
+    *resultado = e ? entrada : NULL;
+    return 0;
+}
+
+int closedir(DIR *d)
+{
+    REAL(int, "closedir", DIR *);
+    pthread_mutex_lock(&trava);
+    struct pasta **p = achar(d), *velha = *p;
+    if (velha) {
+        *p = velha->seguinte;
+        for (size_t i = 0; i < velha->n; i++)
+            free(velha->itens[i]);
+        free(velha->itens);
+        free(velha);
+    }
+    pthread_mutex_unlock(&trava);
+    return real(d);
 }

@@ -33,4 +33,23 @@ INSERT INTO tblCFOP (CODIGO) VALUES ('1102')")
             vizinho.Kill()
         End Try
     End Sub
+
+    <Fact>
+    Public Sub Fica_a_versao_mais_nova_do_estado_da_empresa_mesmo_escrita_antes_da_antiga()
+        Pastas.Limpar()
+        Banco.Recriar("COMERCIAL", "referencia.sql")
+        Banco.Conectar("COMERCIAL")
+        ' Written newer first; the program keeps the version of the file listed last, as NTFS lists them.
+        For Each tabela In {"SP26.3.A", "SP26.2.B", "RJ26.2.B"}
+            File.WriteAllText(Application.StartupPath & "\Importar\IBPT\TabelaIBPTax" & tabela & ".csv",
+                              "codigo;ex;tipo;descricao;nacionalfederal;importadosfederal;estadual;municipal;vigenciainicio;vigenciafim;chave;versao;fonte" & vbLf &
+                              "01012100;;0;Cavalos;13.45;15.45;18.00;0.00;01/01/2026;30/06/2026;A1B2C3;" & tabela.Substring(2) & ";IBPT" & vbLf)
+        Next
+        Using janelas As New Tela()
+            Dim form = Programa.Forms.Form1
+            form.Show()
+            Tela.Clicar(form, "btnAtualizarIBPT")
+        End Using
+        Assert.Equal({"26.3.A|SP"}, Banco.Consultar("COMERCIAL", "SELECT versao, Estado FROM tblIBPT").Rows.Cast(Of DataRow).Select(Function(r) String.Join("|", r.ItemArray)))
+    End Sub
 End Class
