@@ -99,6 +99,8 @@ Public Class BancoOnlineTests
 
     <Fact>
     Public Sub Cria_a_estrutura_online_e_depois_acrescenta_as_colunas_novas()
+        ' No folder list, or opening the maintenance form would add its tables to COMERCIAL.
+        Pastas.Limpar()
         Banco.Recriar("COMERCIAL", "CREATE TABLE tblCadastroCaixa(id int IDENTITY(1,1) NOT NULL, NumCadCaixa nvarchar(50), Valor decimal(18, 2), Obs nvarchar(max))
 CREATE TABLE tblCortesia(id int IDENTITY(1,1) NOT NULL, NomeCliente nvarchar(100), Data datetime)")
         Banco.Conectar("COMERCIAL")
