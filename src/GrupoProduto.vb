@@ -35,7 +35,9 @@ Module GrupoProduto
 	[ModeloImpressora] [nvarchar](max) NULL)"
     ''' <summary>
     ''' This count accepts nvarchar of any length. At 2 or more, both columns exist and
-    ''' ModeloImpressora is copied. Otherwise it is left out of the copy and arrives NULL.
+    ''' ModeloImpressora is copied. Otherwise it is left out of the copy and arrives NULL. The copy
+    ''' that names ModeloImpressora goes through exec, which compiles it only when it runs: SQL
+    ''' Server compiles a whole batch first, and a table without that column would fail it.
     ''' </summary>
     Dim salvarDadosTblTemporario As String = "declare @quantidade as int;
 declare @Retorno as nvarchar(max);
@@ -56,11 +58,11 @@ select  Cod,GrupoPrduto,Impressora,IdUnica,
 NomePc,DataHoraAtualizacao, Uniao from tblGrupoProduto
 
 if @quantidade >= 2
-insert into tblGrupoProduto_Temporaria
+exec('insert into tblGrupoProduto_Temporaria
 (Cod,GrupoPrduto,Impressora,IdUnica,NomePc,
 DataHoraAtualizacao,Uniao, ModeloImpressora) 
 select  Cod,GrupoPrduto,Impressora,IdUnica,
-NomePc,DataHoraAtualizacao,Uniao,ModeloImpressora from tblGrupoProduto"
+NomePc,DataHoraAtualizacao,Uniao,ModeloImpressora from tblGrupoProduto')"
     Dim criarNovaTbl As String = "CREATE TABLE [dbo].[tblGrupoProduto](
 	[iD] [int] IDENTITY(0,1) NOT NULL,
 	[Cod] [int] NULL,

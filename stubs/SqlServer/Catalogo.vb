@@ -75,7 +75,8 @@ Public Module Catalogo
         Executar(con, $"CREATE TEMP VIEW sys_tables AS SELECT m.rowid AS object_id, m.name COLLATE NOCASE AS name, 'U' AS type FROM {TABELAS}")
         Executar(con, $"CREATE TEMP VIEW sysobjects AS SELECT m.rowid AS id, m.name COLLATE NOCASE AS name, 'U' AS xtype, 'U' AS type FROM {TABELAS}")
         Executar(con, "CREATE TEMP VIEW sys_columns AS SELECT m.rowid AS object_id, p.name COLLATE NOCASE AS name, p.cid + 1 AS column_id, " &
-                 "tipo_id(p.type) AS user_type_id, tipo_id(p.type) AS system_type_id, tamanho(p.type) AS max_length, 1 - p.""notnull"" AS is_nullable " &
+                 "tipo_id(p.type) AS user_type_id, tipo_id(p.type) AS system_type_id, tamanho(p.type) AS max_length, 1 - p.""notnull"" AS is_nullable, " &
+                 "EXISTS (SELECT 1 FROM __identidade i WHERE i.tabela = m.name AND i.coluna = p.name COLLATE NOCASE) AS is_identity " &
                  $"FROM {COLUNAS}")
         Executar(con, $"CREATE TEMP VIEW information_schema_tables AS SELECT {catalogo} AS TABLE_CATALOG, 'dbo' AS TABLE_SCHEMA, " &
                  $"m.name COLLATE NOCASE AS TABLE_NAME, 'BASE TABLE' AS TABLE_TYPE FROM {TABELAS}")

@@ -1,6 +1,6 @@
 ' Stand-in for SQL Server: runs the T-SQL batches of one connection. ScriptDom parses a batch;
-' DECLARE, SET, IF and BEGIN...END run here, and each other statement is handed on to SQLite in
-' its dialect (Traducao), on one SQLite file per database.
+' DECLARE, SET, IF, BEGIN...END and EXEC ('...') run here, and each other statement is handed on
+' to SQLite in its dialect (Traducao), on one SQLite file per database.
 Imports Microsoft.Data.Sqlite
 Imports Microsoft.SqlServer.TransactSql.ScriptDom
 
@@ -75,19 +75,33 @@ Public Class Motor
     Public Function ExecutarLote(sql As String, parametros As Dictionary(Of String, Object)) As List(Of Resultado)
         resultados = New List(Of Resultado)
         variaveis = New Dictionary(Of String, Object)(parametros)
+        RodarLote(sql)
+        Return resultados
+    End Function
+
+    ''' <summary>
+    ''' Runs the text of a batch (of several, split by GO). Each is compiled whole before any of it
+    ''' runs: a column that an existing table lacks stops it with error 207 (Compilacao).
+    ''' </summary>
+    Private Sub RodarLote(sql As String)
         Dim erros As IList(Of ParseError) = Nothing
         Dim script = New TSql160Parser(False).Parse(New StringReader(sql), erros)
         If erros.Count > 0 Then
             resultados.Add(New Resultado With {.ErroNumero = 102, .ErroClasse = 15, .ErroMensagem = erros(0).Message, .Linha = erros(0).Line})
-            Return resultados
+            Return
         End If
         For Each loteScript In DirectCast(script, TSqlScript).Batches
+            Dim invalida = loteScript.Statements.Select(Function(c) Compilacao.ColunaInvalida(c, AddressOf ColunasDe)).FirstOrDefault(Function(c) c IsNot Nothing)
+            If invalida IsNot Nothing Then
+                resultados.Add(New Resultado With {.ErroNumero = 207, .Linha = invalida.StartLine,
+                               .ErroMensagem = $"Invalid column name '{invalida.MultiPartIdentifier.Identifiers.Last().Value}'."})
+                Continue For
+            End If
             For Each comando In loteScript.Statements
                 Executar(comando)
             Next
         Next
-        Return resultados
-    End Function
+    End Sub
 
     Private Sub Executar(comando As TSqlStatement)
         Try
@@ -163,6 +177,14 @@ Public Class Motor
                 Dim real = AcharBanco(nome)
                 If real Is Nothing Then Throw New ErroSql(911, $"Database '{nome}' does not exist. Make sure that the name is entered correctly.")
                 Usar(real)
+            Case TypeOf comando Is ExecuteStatement AndAlso TypeOf DirectCast(comando, ExecuteStatement).ExecuteSpecification.ExecutableEntity Is ExecutableStringList
+                ' EXEC ('...'): the text is a batch of its own, compiled when it runs, without the
+                ' caller's variables.
+                Dim textos = DirectCast(DirectCast(comando, ExecuteStatement).ExecuteSpecification.ExecutableEntity, ExecutableStringList).Strings
+                Dim doChamador = variaveis
+                variaveis = New Dictionary(Of String, Object)
+                RodarLote(String.Concat(textos.Select(Function(v) Convert.ToString(Avaliar(v)))))
+                variaveis = doChamador
             Case TypeOf comando Is PredicateSetStatement
             Case Else
                 Throw New ErroSql(40000, $"The SQL Server stand-in does not run {comando.GetType().Name}.")
@@ -229,6 +251,22 @@ Public Class Motor
             cmd.Parameters.AddWithValue("@n", nome)
             Return CLng(cmd.ExecuteScalar()) > 0
         End Using
+    End Function
+
+    ''' <summary>The columns of a user table, or Nothing when there is no such table.</summary>
+    Private Function ColunasDe(tabela As String) As List(Of String)
+        If Not ExisteTabela(tabela) Then Return Nothing
+        Dim colunas As New List(Of String)
+        Using cmd = con.CreateCommand()
+            cmd.CommandText = "SELECT name FROM pragma_table_info(@t)"
+            cmd.Parameters.AddWithValue("@t", tabela)
+            Using leitor = cmd.ExecuteReader()
+                Do While leitor.Read()
+                    colunas.Add(leitor.GetString(0))
+                Loop
+            End Using
+        End Using
+        Return colunas
     End Function
 
     Private Function ExisteColuna(tabela As String, coluna As String) As Boolean
