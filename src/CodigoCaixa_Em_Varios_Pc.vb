@@ -17,19 +17,22 @@ Module CodigoCaixa_Em_Varios_Pc
 
         Dim Resultado As String = ""
 
-        ' Rerunning adds no second column, because it is added only when missing. The update sets
-        ' CodigoCaixa to the first NumCadCaixa of the same NumeroPcTerminal on every joined row,
-        ' not only null ones; openings with no registered terminal stay null.
-        Dim CmdString As String = "
+        ' Rerunning adds no second column, because it is added only when missing. It is added in a
+        ' batch of its own: SQL Server compiles a whole batch before running it, so one that also
+        ' reads CodigoCaixa fails while the column is missing.
+        Dim CmdColuna As String = "
 declare @QtdColuna as int;
-declare @Resultado as nvarchar(max);
 
 set @QtdColuna = (SELECT COUNT(COLUMN_NAME) AS resultado FROM INFORMATION_SCHEMA.COLUMNS
                    WHERE TABLE_NAME = 'tblAberturaCaixa' AND  COLUMN_NAME = 'CodigoCaixa')
 
 if @QtdColuna = 0
-ALTER TABLE tblAberturaCaixa ADD CodigoCaixa nvarchar(max)
+ALTER TABLE tblAberturaCaixa ADD CodigoCaixa nvarchar(max)"
 
+        ' The update sets CodigoCaixa to the first NumCadCaixa of the same NumeroPcTerminal on
+        ' every joined row, not only null ones; openings with no registered terminal stay null.
+        Dim CmdString As String = "
+declare @Resultado as nvarchar(max);
 
 declare @QtdNull as int;
 set @QtdNull = (select COUNT(*) from tblAberturaCaixa where CodigoCaixa is null)
@@ -60,6 +63,7 @@ select @Resultado as 'Resultado'"
 
         Try
             conII.Open()
+            Call New SqlCommand(CmdColuna, conII).ExecuteNonQuery()
             drII = CmdII.ExecuteReader
             ' The batch returns one row, from its final select.
             If drII.Read Then
@@ -104,13 +108,13 @@ FROM
             drII = CmdII.ExecuteReader
 
         Catch ex As Exception
-
+            Return False
         Finally
             conII.Dispose()
         End Try
 
 
-        ' Appended even when the update throws, because the catch above is empty.
+        ' Appended only when the update ran.
         Dim txt As String = "Gerado CodigoCaixa para Caixa ja abertos."
         Form1.txtScript.Text = Form1.txtScript.Text & vbNewLine & txt
 

@@ -123,6 +123,8 @@ INSERT INTO tblAberturaCaixa (NumeroPcTerminal, QtdVendas) VALUES ('PC2', 5)")
             Dim resumo = Tela.Controle(Of TextBox)(form, "txtScript").Text
             Assert.Contains("qtd tabelas novas incluidas 1", resumo)
             Assert.Contains("Foram atualizados as tabelas", resumo)
+            ' The new tblAberturaCaixa has no CodigoCaixa: the CodigoCaixa step adds it.
+            Assert.NotNull(Pastas.Coluna("COMERCIAL", "tblAberturaCaixa", "CodigoCaixa"))
             Tela.Clicar(form, "btnExcluirTemporarias")
             Assert.DoesNotContain("Temporario_tblAberturaCaixa", Tabelas("COMERCIAL"))
         End Using
