@@ -59,6 +59,8 @@ Public Class Form1
         Catch exce As Exception
             Dim resultado As String = "Erro ao buscar tabelas do banco " & txtNomeBancoDados.Text & "!"
             txtBancoDados.Text &= resultado & vbCrLf
+            Buscar_Tabelas = ""
+            Return False
         End Try
         Dim quantidade As Integer = 0
         Dim QtdRegistros As Integer = 0
@@ -123,6 +125,7 @@ Public Class Form1
                                     Dim reader_Criar_Tabela As New StreamReader(Coneteudo_Da_Tabela_a_Criar)
                                     Dim Eestrutura_Tabela As String
                                     Eestrutura_Tabela = reader_Criar_Tabela.ReadToEnd
+                                    reader_Criar_Tabela.Close()
                                     txtScript.Text = Eestrutura_Tabela
                                     If salvar_nova_tabela(txtScript.Text) = True Then
                                         NovasTebelas = NovasTebelas + 1
@@ -192,6 +195,7 @@ Public Class Form1
             Catch excpt As System.Exception
                 Dim erro As String = "Não foi possivel salvar registro de falha de acesso ao banco de dados! " & script & "!"
                 txtBancoDados.Text &= erro & vbCrLf
+                Return False
             Finally
                 con.Dispose()
                 Cmd.Dispose()
@@ -353,7 +357,6 @@ Public Class Form1
     Public Function Salvat_txt_Analise_financeiro()
         ' Overwrites the list of table names, one per line in name order.
         ' buscar_nomes_tablas_pasta reads this list.
-        Dim Arquivo As New System.IO.StreamWriter("C:\Taltedex_\Atualizacao\Tabelas_Banco_Dados.txt")
         Dim con As New SqlConnection("server = " & Banco_Dados.server & ";database = " & Banco_Dados.database & "; uid = " & Banco_Dados.uid & "; pwd = " & Banco_Dados.pwd & "")
         Dim condigo As String
         Dim con2 As New SqlConnection("server = " & Banco_Dados.server & ";database = " & Banco_Dados.database & "; uid = " & Banco_Dados.uid & "; pwd = " & Banco_Dados.pwd & "")
@@ -371,7 +374,10 @@ order by name"
         Catch exce As Exception
             Dim resultado As String = "Erro ao buscar tabelas do banco " & txtNomeBancoDados.Text & "!"
             txtBancoDados.Text &= resultado & vbCrLf
+            Return False
         End Try
+        ' Opened only once the list was read, so a failed query leaves the earlier file as it was.
+        Dim Arquivo As New System.IO.StreamWriter("C:\Taltedex_\Atualizacao\Tabelas_Banco_Dados.txt")
         Dim quantidade As Integer = 0
         Dim QtdRegistros As Integer = 0
         Dim registro As String
@@ -432,6 +438,7 @@ order by name"
         Catch exce As Exception
             Dim resultado As String = "Erro ao buscar tabelas do banco " & txtNomeBancoDados.Text & "!"
             txtBancoDados.Text &= resultado & vbCrLf
+            Return False
         End Try
         Dim quantidade As Integer = 0
         Dim QtdRegistros As Integer = 0
@@ -806,6 +813,7 @@ order by name"
                 Catch exce As Exception
                     Dim resultado As String = "Erro ao buscar tabelas do banco!"
                     txtBancoDados.Text &= resultado & vbCrLf
+                    Continue For
                 End Try
                 Dim quantidade_colunas As Integer = 0
                 Dim QtdRegistros_colunas As Integer = 0
@@ -834,8 +842,8 @@ order by name"
                         ' the new type and the values are copied into it. The original is dropped
                         ' and re-added with the new type, and the values are copied back. Last,
                         ' the provisional column is dropped and NULLs get defaults. Dropping the
-                        ' original before the first copy would lose its data. Each step catches
-                        ' its own error, so a failed step does not stop the ones after it.
+                        ' original before the first copy would lose its data, so when the
+                        ' provisional column cannot be added or filled the rebuild stops there.
                         excluir_coluna_Provisoria(StrColuna, pegar_nome_campo, pegar_tipo_campo, pegar_Tamanho_campo)
 
                         ' The first column's name is used only in the WHERE of the two copy
@@ -843,22 +851,22 @@ order by name"
                         Dim PrimeiraColunaTabela As String = Primeira_coluna(StrColuna)
 
 
-                        criar_coluna_provisoria(StrColuna, pegar_nome_campo, pegar_tipo_campo, pegar_Tamanho_campo)
+                        If criar_coluna_provisoria(StrColuna, pegar_nome_campo, pegar_tipo_campo, pegar_Tamanho_campo) AndAlso
+                            copiar_coluna_provisoria(StrColuna, pegar_nome_campo, pegar_tipo_campo, pegar_Tamanho_campo, PrimeiraColunaTabela) Then
 
-                        copiar_coluna_provisoria(StrColuna, pegar_nome_campo, pegar_tipo_campo, pegar_Tamanho_campo, PrimeiraColunaTabela)
-
-                        excluir_coluna(StrColuna, pegar_nome_campo, pegar_tipo_campo, pegar_Tamanho_campo)
-                        criar_coluna(StrColuna, pegar_nome_campo, pegar_tipo_campo, pegar_Tamanho_campo)
-
-
-                        copiar_coluna(StrColuna, pegar_nome_campo, pegar_tipo_campo, pegar_Tamanho_campo, PrimeiraColunaTabela)
-
-                        excluir_coluna_Provisoria(StrColuna, pegar_nome_campo, pegar_tipo_campo, pegar_Tamanho_campo)
-
-                        tratar_coluna_Null(StrColuna, pegar_nome_campo, pegar_tipo_campo, pegar_Tamanho_campo)
+                            excluir_coluna(StrColuna, pegar_nome_campo, pegar_tipo_campo, pegar_Tamanho_campo)
+                            criar_coluna(StrColuna, pegar_nome_campo, pegar_tipo_campo, pegar_Tamanho_campo)
 
 
-                        QtdRegistrosAlterados = QtdRegistrosAlterados + 1
+                            copiar_coluna(StrColuna, pegar_nome_campo, pegar_tipo_campo, pegar_Tamanho_campo, PrimeiraColunaTabela)
+
+                            excluir_coluna_Provisoria(StrColuna, pegar_nome_campo, pegar_tipo_campo, pegar_Tamanho_campo)
+
+                            tratar_coluna_Null(StrColuna, pegar_nome_campo, pegar_tipo_campo, pegar_Tamanho_campo)
+
+
+                            QtdRegistrosAlterados = QtdRegistrosAlterados + 1
+                        End If
                     End If
                     QtdRegistros_colunas = QtdRegistros_colunas + 1
                 Next
@@ -1032,7 +1040,7 @@ order by name"
             Cmd.Dispose()
 
         End Try
-        Return True
+        Return False
 
     End Function
 
@@ -1049,7 +1057,7 @@ order by name"
         If quantidade = "-1" Then
             novatabela = "(max)"
         Else
-            novatabela = "(" & quantidade / 2 & ")"
+            novatabela = "(" & If(tipo_dado = "nvarchar", quantidade / 2, quantidade) & ")"
         End If
         If tipo_dado = "datetime" Then
             Novo_tipo = tipo_dado
@@ -1066,6 +1074,9 @@ order by name"
         End If
         If tipo_dado = "date" Then
             Novo_tipo = tipo_dado
+        End If
+        If tipo_dado = "time" Then
+            Novo_tipo = tipo_dado & " (7)"
         End If
         ' Precision and scale are not in the exported files, only max_length, so numeric and
         ' decimal are always created as (18,2).
@@ -1104,7 +1115,7 @@ order by name"
             Cmd.Dispose()
 
         End Try
-        Return True
+        Return False
 
     End Function
 
@@ -1115,13 +1126,13 @@ order by name"
         Novo_tipo = ""
 
         ' sys.columns.max_length is in bytes, and -1 marks a (max) column. An nvarchar character
-        ' takes two bytes, so a stored 100 becomes "(" & 100 / 2 & ")" = "(50)".
-        ' criar_coluna_provisoria and tratar_coluna_Null repeat this halving, so keep the three in
-        ' step.
+        ' takes two bytes, so a stored 100 becomes "(" & 100 / 2 & ")" = "(50)"; a varchar one
+        ' takes one, so its size stays. criar_coluna_provisoria repeats this rule, so keep the two
+        ' in step.
         If quantidade = "-1" Then
             novatabela = "(max)"
         Else
-            novatabela = "(" & quantidade / 2 & ")"
+            novatabela = "(" & If(tipo_dado = "nvarchar", quantidade / 2, quantidade) & ")"
         End If
         ' Only the types listed below are mapped; for any other type Novo_tipo stays empty and the
         ' ALTER carries no type.
@@ -1178,7 +1189,7 @@ order by name"
             Cmd.Dispose()
 
         End Try
-        Return True
+        Return False
 
     End Function
 
@@ -1393,6 +1404,7 @@ order by name"
                 Catch exce As Exception
                     Dim resultado As String = "Erro ao buscar tabelas do banco " & txtNomeBancoDados.Text & "!"
                     txtBancoDados.Text &= resultado & vbCrLf
+                    Continue For
                 End Try
                 Dim quantidade As Integer = 0
                 Dim QtdRegistros As Integer = 0
@@ -1408,9 +1420,8 @@ order by name"
                     QtdRegistros = QtdRegistros + 1
                 Next
                 ' Only a Descricao with no row in tblConfiguracaoGeral is inserted; existing
-                ' settings keep their stored values.
-                If QtdRegistros = 0 Then
-                    salvar_novas_configuracoes(Descricao, Definicao, Obs)
+                ' settings keep their stored values. Only a setting that was saved is counted.
+                If QtdRegistros = 0 AndAlso salvar_novas_configuracoes(Descricao, Definicao, Obs) Then
                     ' Names are joined with ',' between them; for A then B the result is A','B.
                     If Substituir_Sentenca = "" Then
                         Substituir_Sentenca = Descricao
@@ -1552,6 +1563,8 @@ update tblCortesia set  NomeCliente = '' where NomeCliente is null
 
         Try
             con.Open()
+            ' The column script first, in a batch of its own.
+            Call New SqlCommand(comando, con).ExecuteNonQuery()
             Cmd.ExecuteNonQuery()
             Return True
         Catch excpt As System.Exception
@@ -1562,7 +1575,7 @@ update tblCortesia set  NomeCliente = '' where NomeCliente is null
             Cmd.Dispose()
 
         End Try
-        Return True
+        Return False
 
     End Function
 
@@ -2063,8 +2076,8 @@ insert into tblSoftwereHouse (RasaoSocial, NomeFantasia,
     Private Function IncluirNovaColuna(tabela)
         Dim comando As String = "
 IF EXISTS( SELECT * FROM INFORMATION_SCHEMA.COLUMNS 
-            WHERE TABLE_NAME = 'tblproduto' 
-            AND  COLUMN_NAME = 'Id_Empresa')
+            WHERE TABLE_NAME = @tabela 
+            AND  COLUMN_NAME = 'Codigo_Empresa_Titular')
 select 'Tem a coluna'
 
 else
@@ -2076,6 +2089,7 @@ ALTER TABLE " & Identificador(tabela) & " ADD Codigo_Empresa_Titular nvarchar(ma
         Dim comandoBanco As String = comando
         con = New SqlConnection(string_conexao)
         Cmd = New SqlCommand(comandoBanco, con)
+        Cmd.Parameters.AddWithValue("@tabela", tabela)
 
 
         Try
@@ -2136,8 +2150,8 @@ DROP TABLE tblCheque
 
 "
 
-        ' strCon was built when the form was constructed, not from the current text boxes.
-        con = New SqlConnection(strCon)
+        ' The connection chosen on the form now (Banco_Dados), not the one of its construction.
+        con = New SqlConnection("server = " & Banco_Dados.server & ";database = " & Banco_Dados.database & "; uid = " & Banco_Dados.uid & "; pwd = " & Banco_Dados.pwd & "")
         Cmd = New SqlCommand(comandoBanco, con)
 
 

@@ -283,7 +283,7 @@ Public Class FormAtualizadorInicial
                 Catch ex As Exception
                     Dim Mensgaem As String = "Erro ao buscar tabelas do banco " & txtNomeBancoDados.Text & "!"
                     txtBancoDados.Text += Mensgaem & vbNewLine
-
+                    Continue For
                 End Try
                 Dim banco_coluna_quantidade As Integer = 0
                 Dim banco_coluna_quantidade2 As Integer = 0
@@ -294,10 +294,10 @@ Public Class FormAtualizadorInicial
                     Dim info_banco As String = Des_banco & vbNewLine & Definicao_banco & vbNewLine & Obs_banco
                     banco_coluna_quantidade2 += 1
                 Next
-                ' This is the row count from the loop above; zero means the Descricao is new.
-                If banco_coluna_quantidade2 = 0 Then 'SO VAI SALVAR SE NAO TIVER JA A CONFIGURAÇÃO NO BANCO
-                    'chama função para salvar o novo dado caso não exista
-                    salvar_novas_configuracoes(PrimeiraLinha, SegundaLinha, TerceiraLinha)
+                ' This is the row count from the loop above; zero means the Descricao is new. Only
+                ' a setting that was saved is listed and counted.
+                'chama função para salvar o novo dado caso não exista
+                If banco_coluna_quantidade2 = 0 AndAlso salvar_novas_configuracoes(PrimeiraLinha, SegundaLinha, TerceiraLinha) Then 'SO VAI SALVAR SE NAO TIVER JA A CONFIGURAÇÃO NO BANCO
                     If Retornado = "" Then
                         Retornado = PrimeiraLinha
                     Else
@@ -356,7 +356,7 @@ Public Class FormAtualizadorInicial
             Cmd.Dispose()
         End Try
 
-        Return True
+        Return False
     End Function
 
 
@@ -422,6 +422,8 @@ update tblCortesia set  NomeCliente = '' where NomeCliente is null
         Cmd = New SqlCommand(strCmdSalvar, Con)
         Try
             Con.Open()
+            ' The column script first, in a batch of its own.
+            Call New SqlCommand(strcmd, Con).ExecuteNonQuery()
             Cmd.ExecuteNonQuery()
             Return True
         Catch ex As Exception
@@ -618,7 +620,7 @@ update tblCortesia set  NomeCliente = '' where NomeCliente is null
                 Catch ex As Exception
                     Dim Mensgaem As String = "Erro ao buscar tabelas do banco!"
                     txtBancoDados.Text += Mensgaem & vbNewLine
-
+                    Continue For
                 End Try
                 Dim banco_coluna_nome As String
                 Dim banco_coluna_tipo As String
@@ -650,17 +652,19 @@ update tblCortesia set  NomeCliente = '' where NomeCliente is null
                         ' original is dropped and recreated with the definition from the file, the
                         ' values are copied back, and the provisorio_ column is dropped again. The
                         ' first drop fails whenever no leftover exists, and
-                        ' excluir_coluna_Provisoria catches that error.
+                        ' excluir_coluna_Provisoria catches that error. The original is dropped only
+                        ' once the provisorio_ column holds its values.
                         excluir_coluna_Provisoria(texto_Buscar_Pasta, PrimeiraLinha, SegundaLinha, TerceiraLinha)
                         coluna_inicial = Primeira_coluna(texto_Buscar_Pasta)
-                        criar_coluna_provisoria(texto_Buscar_Pasta, PrimeiraLinha, SegundaLinha, TerceiraLinha)
-                        copiar_coluna_provisoria(texto_Buscar_Pasta, PrimeiraLinha, SegundaLinha, TerceiraLinha, coluna_inicial)
-                        excluir_coluna(texto_Buscar_Pasta, PrimeiraLinha, SegundaLinha, TerceiraLinha)
-                        criar_coluna(texto_Buscar_Pasta, PrimeiraLinha, SegundaLinha, TerceiraLinha)
-                        copiar_coluna(texto_Buscar_Pasta, PrimeiraLinha, SegundaLinha, TerceiraLinha, coluna_inicial)
-                        excluir_coluna_Provisoria(texto_Buscar_Pasta, PrimeiraLinha, SegundaLinha, TerceiraLinha)
-                        tratar_coluna_Null(texto_Buscar_Pasta, PrimeiraLinha, SegundaLinha, TerceiraLinha)
-                        Contador_Coluna += 1
+                        If criar_coluna_provisoria(texto_Buscar_Pasta, PrimeiraLinha, SegundaLinha, TerceiraLinha) AndAlso
+                            copiar_coluna_provisoria(texto_Buscar_Pasta, PrimeiraLinha, SegundaLinha, TerceiraLinha, coluna_inicial) Then
+                            excluir_coluna(texto_Buscar_Pasta, PrimeiraLinha, SegundaLinha, TerceiraLinha)
+                            criar_coluna(texto_Buscar_Pasta, PrimeiraLinha, SegundaLinha, TerceiraLinha)
+                            copiar_coluna(texto_Buscar_Pasta, PrimeiraLinha, SegundaLinha, TerceiraLinha, coluna_inicial)
+                            excluir_coluna_Provisoria(texto_Buscar_Pasta, PrimeiraLinha, SegundaLinha, TerceiraLinha)
+                            tratar_coluna_Null(texto_Buscar_Pasta, PrimeiraLinha, SegundaLinha, TerceiraLinha)
+                            Contador_Coluna += 1
+                        End If
                     End If
                 Next
                 ' No row means the column is absent from the table, so it is added and its NULLs
@@ -825,7 +829,7 @@ update tblCortesia set  NomeCliente = '' where NomeCliente is null
             Cmd.Dispose()
         End Try
 
-        Return True
+        Return False
     End Function
     Private Function criar_coluna_provisoria(tabela, coluna, tipo_dado, quantidade)
         Dim quantidade_caracteres As String = ""
@@ -835,8 +839,8 @@ update tblCortesia set  NomeCliente = '' where NomeCliente is null
             quantidade_caracteres = "(max)"
         Else
             ' sys.columns reports max_length in bytes, and nvarchar takes two bytes per character,
-            ' so 100 becomes (50).
-            quantidade_caracteres = "(" & quantidade / 2 & ")"
+            ' so 100 becomes (50); varchar takes one, so its size stays.
+            quantidade_caracteres = "(" & If(tipo_dado = "nvarchar", quantidade / 2, quantidade) & ")"
         End If
         ' Only the types tested here are mapped; for any other type dado stays empty and the ADD
         ' carries no type.
@@ -898,17 +902,17 @@ update tblCortesia set  NomeCliente = '' where NomeCliente is null
             Cmd.Dispose()
         End Try
 
-        Return True
+        Return False
     End Function
 
     Private Function criar_coluna(tabela, coluna, tipo_dado, quantidade)
         Dim quantidade_caracteres As String = ""
         Dim dado As String = ""
-        ' Same size rule as criar_coluna_provisoria: -1 becomes (max), any other value is halved.
+        ' Same size rule as criar_coluna_provisoria: -1 becomes (max), an nvarchar size is halved.
         If quantidade = "-1" Then
             quantidade_caracteres = "(max)"
         Else
-            quantidade_caracteres = "(" & quantidade / 2 & ")"
+            quantidade_caracteres = "(" & If(tipo_dado = "nvarchar", quantidade / 2, quantidade) & ")"
         End If
         If tipo_dado = "datetime" Then
             dado = tipo_dado
@@ -965,7 +969,7 @@ update tblCortesia set  NomeCliente = '' where NomeCliente is null
             Cmd.Dispose()
         End Try
 
-        Return True
+        Return False
     End Function
 
     ''' <summary>
@@ -1142,7 +1146,8 @@ DESEJA CONTINUAR A ATUALIZAÇÃO MESMO ASSIM?", vbYesNo, "ALERTA DE BACKUP")
         Catch ex As Exception
             Dim Mensgaem As String = "Erro ao buscar tabelas do banco " & txtNomeBancoDados.Text & "!"
             txtBancoDados.Text += Mensgaem & vbNewLine
-
+            Buscar_Tabelas = ""
+            Return False
         End Try
         Dim Contador_Resultado As Integer = 0
         Dim ContadorLinhasTotal As Integer = 0
@@ -1217,6 +1222,7 @@ DESEJA CONTINUAR A ATUALIZAÇÃO MESMO ASSIM?", vbYesNo, "ALERTA DE BACKUP")
 
                                     Dim objReader_ab As New StreamReader(achoucoluna)
                                     Dim attexto_ab As String = objReader_ab.ReadToEnd()
+                                    objReader_ab.Close()
                                     txtScript.Text = attexto_ab
                                     ' The whole file runs as one command, so it must not contain
                                     ' GO separators, which only client tools understand.
@@ -1292,6 +1298,7 @@ DESEJA CONTINUAR A ATUALIZAÇÃO MESMO ASSIM?", vbYesNo, "ALERTA DE BACKUP")
             Catch ex As Exception
                 Dim Mensgaem As String = "Não foi possivel salvar registro de falha de acesso ao banco de dados! " & script & "!"
                 txtBancoDados.Text += Mensgaem & vbNewLine
+                Return False
             Finally
                 Con.Dispose()
                 Cmd.Dispose()

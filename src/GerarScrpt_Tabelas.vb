@@ -45,7 +45,8 @@ Module GerarScrpt_Tabelas
                     'Pegar todas as informações da tabela atual, quais as colunas e qual o tipo de dados desta coluna
                     Dim ComandoSql As New SqlClient.SqlCommand("SELECT  sys.columns.name AS COLUNA,
             sys.types.name AS TIPO,
-            sys.columns.max_length AS TAMANHO
+            sys.columns.max_length AS TAMANHO,
+            sys.columns.is_identity AS IDENTIDADE
             FROM    sys.columns 
             INNER JOIN sys.tables ON sys.columns.object_id = sys.tables.object_id
             INNER JOIN sys.types ON sys.columns.user_type_id = sys.types.user_type_id
@@ -59,8 +60,8 @@ Module GerarScrpt_Tabelas
                     Dim data As New SqlClient.SqlDataAdapter
                     Dim QuantidadeRows As Integer
                     Dim QuantidadeAtual2 As Integer
-                    ' If this fill fails, no result table exists. The row loop then throws, and
-                    ' the outer Catch skips the table without writing a file.
+                    ' If this fill fails, the connection is closed for the next table and this
+                    ' table is reported and skipped without a file.
                     Try
                         ConnAtualizarBanco.Open()
                         data.SelectCommand = ComandoSql
@@ -73,7 +74,9 @@ Module GerarScrpt_Tabelas
                         ConnAtualizarBanco.Close()
 
                     Catch ex As Exception
-
+                        ConnAtualizarBanco.Close()
+                        MsgBox("Erro ao buscar as colunas da tabela " & NomeTabela & ": " & ex.Message)
+                        Continue For
                     End Try
                     QuantidadeRows = 0
                     QuantidadeAtual2 = 0
@@ -93,14 +96,19 @@ Module GerarScrpt_Tabelas
             INNER JOIN sys.tables ON sys.columns.object_id = sys.tables.object_id
             INNER JOIN sys.types ON sys.columns.user_type_id = sys.types.user_type_id").Rows(x)("TAMANHO")
 
+                            ' An identity column of the table gets IDENTITY(1,1) NOT NULL.
+                            Dim IDENTIDADE As String = If(ds.Tables("sys.columns 
+            INNER JOIN sys.tables ON sys.columns.object_id = sys.tables.object_id
+            INNER JOIN sys.types ON sys.columns.user_type_id = sys.types.user_type_id").Rows(x)("IDENTIDADE"), " IDENTITY(1,1) NOT NULL", "")
+
                             QuantidadeRows = QuantidadeRows + 1
                             ' The header text must match the one built before the loop. Only the
-                            ' first column in column_id order matches it, so that column always
-                            ' gets IDENTITY(1,1) NOT NULL and the rest do not.
+                            ' first column in column_id order matches it, so only that column is
+                            ' written without a comma before it.
                             If SqlCreateTabela = "CREATE TABLE dbo." & NomeTabela & "(" Then
-                                SqlCreateTabela = SqlCreateTabela & vbCrLf & COLUNA & " " & ConverterTabelas(Criar_coluna(TIPO, TAMANHO)) & " IDENTITY(1,1) NOT NULL"
+                                SqlCreateTabela = SqlCreateTabela & vbCrLf & COLUNA & " " & ConverterTabelas(Criar_coluna(TIPO, TAMANHO)) & IDENTIDADE
                             Else
-                                SqlCreateTabela = SqlCreateTabela & "," & vbCrLf & COLUNA & " " & ConverterTabelas(Criar_coluna(TIPO, TAMANHO))
+                                SqlCreateTabela = SqlCreateTabela & "," & vbCrLf & COLUNA & " " & ConverterTabelas(Criar_coluna(TIPO, TAMANHO)) & IDENTIDADE
                             End If
 
 
@@ -116,29 +124,30 @@ Module GerarScrpt_Tabelas
                     ds.Clear()
 
                 Catch ex As Exception
+                    MsgBox("Erro ao gerar o script de uma tabela: " & ex.Message)
                 End Try
             Next
 
 
         Catch ex As Exception
             MsgBox("Erro: " & ex.ToString)
+            Return False
         End Try
 
 
-        ' Every path returns False, so the result does not tell success from failure.
-        Return False
+        Return True
     End Function
     Private Sub SalvarNovaTabelaPasta(NomeTabela, ScriptTabela)
         Try
             ' The file is named after the table and overwrites any earlier file with that name. If
-            ' the folder is missing, the write fails silently.
+            ' the folder is missing, or the file cannot be written, the user is told.
             Dim arquivoNovaTabela As String = "C:\Taltedex_\Atualizacao\Tabelas_a_Criar\" & NomeTabela & ".txt"
             Dim Escritor As System.IO.StreamWriter
             Escritor = New System.IO.StreamWriter(arquivoNovaTabela)
             Escritor.WriteLine(ScriptTabela)
             Escritor.Close()
         Catch ex As Exception
-
+            MsgBox("Não foi possível salvar o script da tabela " & NomeTabela & ": " & ex.Message)
         End Try
     End Sub
     Private Function Criar_coluna(tipo_dado, quantidade)
@@ -151,9 +160,10 @@ Module GerarScrpt_Tabelas
             If quantidade = "-1" Then
                 tamMax = "(max)"
             Else
-                ' max_length is in bytes and is halved into a character count, for example 100
-                ' becomes "(50)". A value of -1 stands for max.
-                tamMax = "(" & quantidade / 2 & ")"
+                ' max_length is in bytes: for nvarchar and nchar it is halved into a character
+                ' count, for example 100 becomes "(50)"; for the one-byte types it is the count. A
+                ' value of -1 stands for max.
+                tamMax = "(" & If(tipo_dado = "nvarchar" Or tipo_dado = "nchar", quantidade / 2, quantidade) & ")"
             End If
 
             If tipo_dado = "datetime2" Then
@@ -206,6 +216,9 @@ Module GerarScrpt_Tabelas
                 If retorno = tipo_dado Then
                     retorno = retorno & "(20)"
                 End If
+            End If
+            If tipo_dado = "char" Or tipo_dado = "nchar" Or tipo_dado = "binary" Or tipo_dado = "varbinary" Then
+                retorno = " " & tipo_dado & " " & tamMax & ""
             End If
 
         Catch ex As Exception

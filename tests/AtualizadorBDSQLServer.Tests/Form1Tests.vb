@@ -16,6 +16,20 @@ Public Class Form1Tests
         Banco.Conectar("COMERCIAL")
     End Sub
 
+    ''' <summary>
+    ''' The columns of comercial.sql that an update rebuilds or adds, as the reference has them: a
+    ''' varchar size is in characters, on a rebuild and on a new column (an odd one too); a time
+    ''' column keeps its value; a column whose new type has no mapping (bit) keeps its own.
+    ''' </summary>
+    Friend Shared Sub ConferirColunasRefeitas()
+        Assert.Equal(30, CInt(Pastas.Coluna("COMERCIAL", "tblCadastroCaixa", "Serie")("TAMANHO")))
+        Assert.Equal("S1", Banco.Valor("COMERCIAL", "SELECT Serie FROM tblCadastroCaixa"))
+        Assert.Equal(15, CInt(Pastas.Coluna("COMERCIAL", "tblCortesia", "Telefone")("TAMANHO")))
+        Assert.Equal(5, CInt(Pastas.Coluna("COMERCIAL", "tblAberturaCaixa", "HoraAbertura")("TAMANHO")))
+        Assert.Equal("08:30:00", CStr(Banco.Valor("COMERCIAL", "SELECT HoraAbertura FROM tblAberturaCaixa")))
+        Assert.Equal(1, CInt(Banco.Valor("COMERCIAL", "SELECT Ativo FROM tblCadastroCaixa")))
+    End Sub
+
     Private Shared Function Tabelas(nomeBanco As String) As IEnumerable(Of String)
         Return Banco.Consultar(nomeBanco, "SELECT name FROM SYSOBJECTS WHERE XTYPE='U'").Rows.Cast(Of DataRow).Select(Function(r) CStr(r(0)))
     End Function
@@ -42,16 +56,51 @@ Public Class Form1Tests
     End Sub
 
     <Fact>
+    Public Sub Sem_o_banco_COMERCIAL_abre_e_lista_os_bancos()
+        Pastas.Limpar()
+        Banco.Recriar("OUTRO")
+        Banco.Recriar("COMERCIAL")
+        Banco.Executar("master", "DROP DATABASE COMERCIAL")
+        Banco.Conectar("OUTRO")
+        Using janelas As New Tela()
+            Dim form = Abrir()
+            Assert.Contains("OUTRO", Tela.Controle(Of ComboBox)(form, "txtNomeBancoDados").Items.Cast(Of String))
+        End Using
+        Banco.Recriar("COMERCIAL")
+    End Sub
+
+    <Fact>
     Public Sub Salvar_Estrutura_tabela_escreve_a_lista_os_scripts_e_as_colunas()
         Pastas.Limpar()
         Banco.Recriar("COMERCIAL")
-        Banco.Recriar("REFERENCIA", "referencia.sql")
+        Banco.Recriar("REFERENCIA", "referencia.sql", "CREATE TABLE tblSemIdentidade(Codigo char(3), Nome nchar(4), Foto varbinary(10), Serie varchar(30))")
         Pastas.Exportar("REFERENCIA")
-        Assert.Equal(Tabelas("REFERENCIA").OrderBy(Function(t) t), File.ReadAllLines(Pastas.Atualizacao & "\Tabelas_Banco_Dados.txt").OrderBy(Function(t) t))
+        Dim lista = File.ReadAllLines(Pastas.Atualizacao & "\Tabelas_Banco_Dados.txt")
+        Assert.Equal(Tabelas("REFERENCIA").OrderBy(Function(t) t), lista.OrderBy(Function(t) t))
         Dim script = File.ReadAllText(Pastas.Atualizacao & "\Tabelas_a_Criar\tblCadastroCaixa.txt")
         Assert.StartsWith("CREATE TABLE dbo.tblCadastroCaixa(" & vbCrLf & "id int IDENTITY(1,1) NOT NULL," & vbCrLf & "NumCadCaixa", script)
+        ' No IDENTITY where the table has none, and each size as the column has it.
+        Assert.Equal("CREATE TABLE dbo.tblSemIdentidade(" & vbCrLf & "Codigo  char (3)," & vbCrLf & "Nome  nchar (4)," & vbCrLf & "Foto  varbinary (10)," & vbCrLf & "Serie  varchar (30))",
+                     File.ReadAllText(Pastas.Atualizacao & "\Tabelas_a_Criar\tblSemIdentidade.txt").TrimEnd())
         Assert.Equal({"NomePc", "nvarchar", "100"}, File.ReadAllLines(Pastas.Atualizacao & "\Colunas_das_Tabelas\tblCadastroCaixa\NomePc.txt"))
         Assert.Equal({"ValorTotal", "decimal", "9"}, File.ReadAllLines(Pastas.Atualizacao & "\Colunas_das_Tabelas\tblProdVendido\ValorTotal.txt"))
+
+        ' A script that cannot be written is reported.
+        Directory.Delete(Pastas.Atualizacao & "\Tabelas_a_Criar", True)
+        Try
+            Assert.Contains(Pastas.Exportar("REFERENCIA"), Function(m) m.StartsWith("Não foi possível salvar o script da tabela tblCadastroCaixa"))
+        Finally
+            Directory.CreateDirectory(Pastas.Atualizacao & "\Tabelas_a_Criar")
+        End Try
+        ' A database that can no longer be read leaves the list as it was.
+        Using janelas As New Tela()
+            Dim form = Abrir()
+            Banco.Executar("master", "DROP DATABASE REFERENCIA")
+            SqlClient.SqlConnection.ClearAllPools()
+            Tela.Controle(Of ComboBox)(form, "txtNomeBancoDados").SelectedItem = "REFERENCIA"
+            Tela.Clicar(form, "btnSalvar_Nome_tabelas")
+        End Using
+        Assert.Equal(lista, File.ReadAllLines(Pastas.Atualizacao & "\Tabelas_Banco_Dados.txt"))
     End Sub
 
     <Fact>
@@ -61,7 +110,8 @@ Public Class Form1Tests
             Dim form = Abrir()
             janelas.Mensagens.Clear()
             Tela.Clicar(form, "btnTeste")
-            Assert.Contains("Colunas verificadas com sucesso!" & vbCrLf & "Foram criadas 1 novas colunas." & vbCrLf & "Foram atualizadas 1 colunas.", janelas.Mensagens)
+            Assert.Contains("Colunas verificadas com sucesso!" & vbCrLf & "Foram criadas 2 novas colunas." & vbCrLf & "Foram atualizadas 3 colunas.", janelas.Mensagens)
+            ConferirColunasRefeitas()
             Assert.Equal(-1, CInt(Pastas.Coluna("COMERCIAL", "tblGrupoProduto", "ModeloImpressora")("TAMANHO")))
             Assert.Equal("CAIXA ANTIGO", Banco.Valor("COMERCIAL", "SELECT NomePc FROM tblCadastroCaixa"))
             Assert.Equal(1, CInt(Banco.Valor("COMERCIAL", "SELECT COUNT(*) FROM tblProdVendido")))
@@ -75,7 +125,7 @@ Public Class Form1Tests
         Banco.Recriar("REFERENCIA", "referencia.sql")
         Banco.Executar("REFERENCIA", "INSERT INTO tblConfiguracaoGeral (Descricao, Definicao, Obs) VALUES ('UsarBalanca', '', 'Usa balanca')
 INSERT INTO tblConfiguracaoAcai (Descricao, Definicao, Obs) VALUES ('Tamanho', '500', 'ml')")
-        Banco.Recriar("COMERCIAL", "referencia.sql")
+        Banco.Recriar("COMERCIAL", "referencia.sql", "ALTER TABLE tblConfiguracaoterminal DROP COLUMN UsarTaxaServicoTerminal")
         Banco.Conectar("COMERCIAL")
         Using janelas As New Tela()
             Dim listadas As String() = Nothing
@@ -92,6 +142,7 @@ INSERT INTO tblConfiguracaoAcai (Descricao, Definicao, Obs) VALUES ('Tamanho', '
             Assert.Equal(".", Banco.Valor("COMERCIAL", "SELECT Definicao FROM tblConfiguracaoGeral WHERE Descricao = 'UsarBalanca'"))
             Assert.Equal({"UsarBalanca"}, listadas)
             Assert.Equal("EMPRESA EXEMPLO LTDA", Banco.Valor("COMERCIAL", "SELECT RasaoSocial FROM tblSoftwereHouse"))
+            Assert.NotNull(Pastas.Coluna("COMERCIAL", "tblConfiguracaoterminal", "UsarTaxaServicoTerminal"))
         End Using
     End Sub
 
@@ -152,14 +203,17 @@ CREATE TABLE tblSobra(id int)")
     Public Sub Limpar_Vendas_realizadas_so_apaga_as_vendas_com_Sim()
         Pastas.Limpar()
         Banco.Recriar("COMERCIAL", "referencia.sql")
+        Banco.Recriar("OUTRO", "referencia.sql")
         Banco.Conectar("COMERCIAL")
-        For Each resposta In {DialogResult.No, DialogResult.Yes}
-            Using janelas As New Tela(DialogResult.OK, DialogResult.OK, resposta)
+        ' No and Yes, then Yes on another database chosen in the box.
+        For Each caso In {(DialogResult.No, "COMERCIAL"), (DialogResult.Yes, "COMERCIAL"), (DialogResult.Yes, "OUTRO")}
+            Using janelas As New Tela(DialogResult.OK, DialogResult.OK, caso.Item1)
                 Dim form = Abrir()
+                Tela.Controle(Of ComboBox)(form, "txtNomeBancoDados").SelectedItem = caso.Item2
                 Tela.Clicar(form, "btnLimparVendas")
-                Assert.Equal(resposta = DialogResult.No, Tabelas("COMERCIAL").Contains("tblProdVendido"))
-                Assert.Equal(resposta = DialogResult.No, Tabelas("COMERCIAL").Contains("tblAberturaCaixa"))
-                Assert.Contains("tblDadosEmpresa", Tabelas("COMERCIAL"))
+                Assert.Equal(caso.Item1 = DialogResult.No, Tabelas(caso.Item2).Contains("tblProdVendido"))
+                Assert.Equal(caso.Item1 = DialogResult.No, Tabelas(caso.Item2).Contains("tblAberturaCaixa"))
+                Assert.Contains("tblDadosEmpresa", Tabelas(caso.Item2))
             End Using
         Next
     End Sub

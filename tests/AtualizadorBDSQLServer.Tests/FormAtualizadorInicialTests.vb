@@ -207,8 +207,9 @@ Public Class AtualizarTests
             Assert.Equal({"UsarBalanca"}, listadas)
             Dim resumo = Tela.Controle(Of TextBox)(form, "txtScript").Text
             Assert.Contains("Foram criadas 6 novas tabelas!", resumo)
-            Assert.Contains("Foram criadas 1 novas colunas.", resumo)
-            Assert.Contains("Foram atualizadas 1 colunas.", resumo)
+            Assert.Contains("Foram criadas 2 novas colunas.", resumo)
+            Assert.Contains("Foram atualizadas 3 colunas.", resumo)
+            Form1Tests.ConferirColunasRefeitas()
         End Using
     End Sub
 End Class

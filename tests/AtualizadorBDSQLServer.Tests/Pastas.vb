@@ -23,16 +23,21 @@ Friend Module Pastas
         Directory.CreateDirectory(Atualizacao & "\Backup")
     End Sub
 
-    ''' <summary>Exports a database's structure with the maintenance form's "Salvar Estrutura tabela".</summary>
-    Public Sub Exportar(nomeBanco As String)
+    ''' <summary>
+    ''' Exports a database's structure with the maintenance form's "Salvar Estrutura tabela"; gives
+    ''' the messages shown meanwhile.
+    ''' </summary>
+    Public Function Exportar(nomeBanco As String) As String()
         Banco.Conectar(nomeBanco)
         Using janelas As New Tela()
             Dim form = Programa.Forms.Form1
             form.Show()
             Tela.Controle(Of ComboBox)(form, "txtNomeBancoDados").SelectedItem = nomeBanco
+            janelas.Mensagens.Clear()
             Tela.Clicar(form, "btnSalvar_Nome_tabelas")
+            Return janelas.Mensagens.ToArray()
         End Using
-    End Sub
+    End Function
 
     ''' <summary>Copies the fiscal CSV files of Dados\Importar beside the program.</summary>
     Public Sub CopiarImportar()

@@ -31,12 +31,15 @@ CREATE TABLE [dbo].[tblAberturaCaixa](
 	[id] [int] IDENTITY(1,1) NOT NULL,
 	[NumeroPcTerminal] [nvarchar](50) NULL,
 	[DataAbertura] [date] NULL,
+	[HoraAbertura] [time](7) NULL,
 	[CodigoCaixa] [nvarchar](max) NULL)
 CREATE TABLE [dbo].[tblCadastroCaixa](
 	[id] [int] IDENTITY(1,1) NOT NULL,
 	[NumCadCaixa] [nvarchar](50) NULL,
 	[NumeroPcTerminal] [nvarchar](50) NULL,
-	[NomePc] [nvarchar](50) NULL)
+	[NomePc] [nvarchar](50) NULL,
+	[Serie] [varchar](30) NULL,
+	[Ativo] [bit] NULL)
 CREATE TABLE [dbo].[tblSoftwereHouse](
 	[Cod] [int] IDENTITY(1,1) NOT NULL,
 	[RasaoSocial] [nvarchar](100) NULL,
@@ -69,7 +72,8 @@ CREATE TABLE [dbo].[tblConfiguracaoterminal](
 CREATE TABLE [dbo].[tblCortesia](
 	[id] [int] IDENTITY(1,1) NOT NULL,
 	[CodigoCliente] [nvarchar](50) NULL,
-	[NomeCliente] [nvarchar](100) NULL)
+	[NomeCliente] [nvarchar](100) NULL,
+	[Telefone] [varchar](15) NULL)
 CREATE TABLE [dbo].[tblIBPT](
 	[id] [int] IDENTITY(1,1) NOT NULL,
 	[codigo] [nvarchar](50) NULL,
