@@ -92,11 +92,10 @@ Public Class Form1Tests
         Finally
             Directory.CreateDirectory(Pastas.Atualizacao & "\Tabelas_a_Criar")
         End Try
-        ' A database that can no longer be read leaves the list as it was.
+        ' A database that cannot be read (a wrong password typed) leaves the list as it was.
         Using janelas As New Tela()
             Dim form = Abrir()
-            Banco.Executar("master", "DROP DATABASE REFERENCIA")
-            SqlClient.SqlConnection.ClearAllPools()
+            Tela.Controle(Of TextBox)(form, "txtSenhaBanco").Text = "errada"
             Tela.Controle(Of ComboBox)(form, "txtNomeBancoDados").SelectedItem = "REFERENCIA"
             Tela.Clicar(form, "btnSalvar_Nome_tabelas")
         End Using
