@@ -36,15 +36,15 @@ Module CriarNovasTabelas
 
     ''' <summary>
     ''' Runs the rebuild in a fixed order. The tables are recreated first, then the data is copied
-    ''' back from the Temporario_ copies, and only then are those copies dropped, because the copy
-    ''' step reads from them. It always returns False, and IncluirTabelasNaoExistentes is not part
-    ''' of this sequence.
+    ''' back from the Temporario_ copies, and only then, when no table failed, are those copies
+    ''' dropped, because the copy step reads from them. It always returns False, and
+    ''' IncluirTabelasNaoExistentes is not part of this sequence.
     ''' </summary>
     Function CriarNovasTabelasBanco()
 
-        SalvarTabelas()
-        ExportarDadosParaTabelasTemporarias()
-        ExcluirTabelaTemporarias()
+        If SalvarTabelas() AndAlso ExportarDadosParaTabelasTemporarias() Then
+            ExcluirTabelaTemporarias()
+        End If
 
 
         Return False
@@ -99,17 +99,15 @@ Module CriarNovasTabelas
                     Dim sLine As String = ""
                     ' Lê o arquivo inteiro
                     sLine = objReader.ReadToEnd()
+                    objReader.Close()
 
                     ' Recebe o resultado
                     colunasAtuaisDaTabela = sLine
-                    ' Total counts script files found, not successful runs. It is incremented
-                    ' before the command executes, so a failing table is still counted.
-                    Total = Total + 1
 
-                    ' @TabelaAtual is captured before the DROP, so the second IF tests the state
-                    ' from before dropping. A T-SQL IF without BEGIN/END governs only the first
-                    ' statement of the appended file script; any later statements run
-                    ' unconditionally.
+                    ' A table is rebuilt only from its Temporario_ copy: it is dropped, when it
+                    ' exists, and created from the script. A table with no copy is left as it is.
+                    ' A T-SQL IF without BEGIN/END governs only the first statement of the appended
+                    ' file script; any later statements run unconditionally.
                     scriptCriarColunas = "
 declare @TemATabela as int;
 declare @TabelaAtual as int;
@@ -117,10 +115,10 @@ declare @TabelaAtual as int;
 set @TemATabela = (select COUNT(*) from " & My.Settings.Nome_Banco & ".information_schema.tables where TABLE_NAME = @NomeTemporario)
 set @TabelaAtual = (select COUNT(*) from " & My.Settings.Nome_Banco & ".information_schema.tables where TABLE_NAME = @NomeTabela)
 
-if @TabelaAtual > 0
+if @TabelaAtual > 0 and @TemATabela > 0
 DROP TABLE " & caminhoArquivo & "
 
-if @TemATabela > 0 and @TabelaAtual = 0
+if @TemATabela > 0
 
 "
                     ' adiciona no final da string
@@ -136,13 +134,15 @@ if @TemATabela > 0 and @TabelaAtual = 0
                     CmdII.Parameters.AddWithValue("@NomeTabela", caminhoArquivo)
                     Try
 
-                        ' Any error for one table is swallowed here, so the loop continues with
-                        ' the next table.
+                        ' An error for one table is shown and counted, and the loop continues with
+                        ' the next table. Total counts the tables whose script ran.
                         conII.Open()
                         drII = CmdII.ExecuteReader()
+                        Total = Total + 1
 
                     Catch nexp As Exception
-
+                        MsgBox(nexp.ToString)
+                        TotalNaoIncluidos = TotalNaoIncluidos + 1
 
                     Finally
 
@@ -160,14 +160,16 @@ if @TemATabela > 0 and @TabelaAtual = 0
         Catch ex As Exception
             ' Only errors outside the per-table Try reach this point, and they end the loop for
             ' every remaining table.
-            MsgBox(ex)
+            MsgBox(ex.ToString)
+            TotalNaoIncluidos = TotalNaoIncluidos + 1
         End Try
         Dim txtFinal As String = "qtd novas tabelas salvas " & Total & ""
 
         Form1.txtScript.Text = Form1.txtScript.Text & Environment.NewLine & txtFinal
 
 
-        Return False
+        ' True only when no table failed.
+        Return TotalNaoIncluidos = 0
 
     End Function
     ''' <summary>
@@ -222,14 +224,15 @@ if @TemATabela > 0 and @TabelaAtual = 0
                 Dim sLine As String = ""
                 ' Lê o arquivo inteiro
                 sLine = objReader.ReadToEnd()
+                objReader.Close()
 
                 ' Recebe o resultado
                 colunasAtuaisDaTabela = sLine
                 ' Counted when the file exists, whether or not the INSERT succeeds.
                 Total = Total + 1
 
-                ' Only the new table's existence is checked. If Temporario_<table> is missing, the
-                ' INSERT raises an error, which the empty Catch below swallows.
+                ' Only the new table's existence is checked. If Temporario_<table> is missing, or
+                ' the INSERT fails otherwise, the error is shown and counted below.
                 scriptCriarColunas = "
 declare @TemATabela as int;
 declare @PrecisaCriar as int;
@@ -252,7 +255,8 @@ select  " & colunasAtuaisDaTabela & " from Temporario_" & caminhoArquivo & ""
                     End If
 
                 Catch nexp As Exception
-
+                    MsgBox(nexp.ToString)
+                    TotalNaoIncluidos = TotalNaoIncluidos + 1
 
                 Finally
 
@@ -272,7 +276,8 @@ select  " & colunasAtuaisDaTabela & " from Temporario_" & caminhoArquivo & ""
         Form1.txtScript.Text = Form1.txtScript.Text & Environment.NewLine & txtFinal
 
 
-        Return False
+        ' True only when no copy failed, so that the copies are kept otherwise.
+        Return TotalNaoIncluidos = 0
 
     End Function
     ''' <summary>
@@ -328,6 +333,7 @@ select  " & colunasAtuaisDaTabela & " from Temporario_" & caminhoArquivo & ""
                 Dim sLine As String = ""
                 ' Lê o arquivo inteiro
                 sLine = objReader.ReadToEnd()
+                objReader.Close()
 
                 ' Recebe o resultado
                 colunasAtuaisDaTabela = sLine
@@ -438,6 +444,7 @@ select @TemATabela as 'TemATabela'"
                 Dim sLine As String = ""
                 ' Lê o arquivo inteiro
                 sLine = objReader.ReadToEnd()
+                objReader.Close()
 
                 ' Recebe o resultado
                 colunasAtuaisDaTabela = sLine

@@ -27,16 +27,15 @@ Module MigrarParaNovoBanco
 
 
     ''' <summary>
-    ''' Runs the whole migration when table tblaberturacaixa has at least one column, meaning it
-    ''' exists. The column type is not checked. The order matters: the logo column is added before
-    ''' the data is copied, the temporary tables are built before they are filled, and originals are
-    ''' dropped only after the copy. Returns True only when this chain ran. Any exception escaping a
-    ''' step returns False.
+    ''' Runs the whole migration when table tblaberturacaixa still has an int column. The order
+    ''' matters: the logo column is added before the data is copied, the temporary tables are built
+    ''' before they are filled, and originals are dropped only after every copy succeeded. Returns
+    ''' True only when this chain ran. Any exception escaping a step returns False.
     ''' </summary>
     Public Function VerificarBancoComNumerosInt()
         Dim strCmdInt As String = "SELECT COUNT(*) AS qtdInt
         FROM INFORMATION_SCHEMA.COLUMNS
-        WHERE TABLE_NAME = 'tblaberturacaixa' "
+        WHERE TABLE_NAME = 'tblaberturacaixa' AND DATA_TYPE = 'int' "
 
         con = New SqlConnection(strCon)
         Cmd = New SqlCommand(strCmdInt, con)
@@ -53,9 +52,10 @@ Module MigrarParaNovoBanco
                 If qtd > 0 Then
                     IncluirColunaImagem()
                     SalvarTabelas()
-                    ExportarDadosParaTabelasTemporarias()
-                    ExcluirTabela()
-                    CriarNovasTabelas.CriarNovasTabelasBanco()
+                    If ExportarDadosParaTabelasTemporarias() Then
+                        ExcluirTabela()
+                        CriarNovasTabelas.CriarNovasTabelasBanco()
+                    End If
                     Return True
                 End If
             End If
@@ -87,6 +87,7 @@ Module MigrarParaNovoBanco
 
             Dim readerII As New System.IO.StreamReader("C:\Taltedex_\Atualizacao\NovoBancoDados\BancoDadosTemporario.txt")
             Dim line As String = readerII.ReadToEnd()
+            readerII.Close()
             ScriptNovoBanco = line
 
         End If
@@ -181,6 +182,7 @@ SELECT COUNT(*) as QtdBanco FROM sys.databases WHERE name = 'COMERCIAL_TEMPORARI
 
                     Dim readerII As New System.IO.StreamReader("C:\Taltedex_\Atualizacao\NovoBancoDados\NovasTabelasBigint\" & CampoID & ".txt")
                     Dim line As String = readerII.ReadToEnd()
+                    readerII.Close()
                     ' Every table created in the file gets the prefix. For example, "CREATE TABLE
                     ' [dbo].[tblX]" becomes "CREATE TABLE [dbo].[Temporario_tblX]". Replace
                     ' compares case-sensitively by default, so the text must match exactly.
@@ -222,11 +224,12 @@ if @PrecisaCriar > 0
                         conII.Open()
 
                         ' ExecuteReader only runs the batch. Disposing the connection closes the
-                        ' unread reader. Errors in this batch are discarded silently.
+                        ' unread reader. An error in this batch is shown.
                         drII = CmdII.ExecuteReader
 
 
                     Catch ex As Exception
+                        MsgBox(ex.ToString)
                     Finally
                         conII.Dispose()
                     End Try
@@ -236,7 +239,7 @@ if @PrecisaCriar > 0
         Catch ex As Exception
             ' One exception here shows a message and skips all remaining rows. The count below
             ' still reports the rows done so far.
-            MsgBox(ex)
+            MsgBox(ex.ToString)
         End Try
 
         Dim qtdfim As String = "qtd tabelas temposrarias salvas " & QtdTabeladeletadas & ""
@@ -247,9 +250,10 @@ if @PrecisaCriar > 0
     ''' <summary>
     ''' The column file is spliced in twice, as the INSERT list and the SELECT list, so columns pair
     ''' up by position. For example, "ID, Nome" gives "insert into Temporario_tblX (ID, Nome) select
-    ''' ID, Nome from tblX".
+    ''' ID, Nome from tblX". Returns True only when no copy failed.
     ''' </summary>
     Private Function ExportarDadosParaTabelasTemporarias()
+        Dim copiou As Boolean = True
         Dim i, w, qtditem As Integer
         Dim itensseparados() As String = {"", ""}
         Dim Vitens, COntemtabela, addicionarFK As String
@@ -289,6 +293,7 @@ if @PrecisaCriar > 0
 
                 Dim readerII As New System.IO.StreamReader("C:\Taltedex_\Atualizacao\NovoBancoDados\ColunasDasTabelas\" & CampoID & ".txt")
                 Dim line As String = readerII.ReadToEnd()
+                readerII.Close()
                 ScriptNovoBanco = line
                 Form1.txtScript.Text = Form1.txtScript.Text & vbNewLine & CampoID
                 QtdTabeladeletadas += 1
@@ -323,7 +328,8 @@ select  " & ScriptNovoBanco & " from " & CampoID & ""
 
                     End If
                 Catch ex As Exception
-                    MsgBox(ex)
+                    MsgBox(ex.ToString)
+                    copiou = False
                 Finally
                     conII.Dispose()
                 End Try
@@ -336,7 +342,7 @@ select  " & ScriptNovoBanco & " from " & CampoID & ""
 
         Dim qtdFinal As String = "qtd execultado: " & QtdTabeladeletadas & ""
         Form1.txtScript.Text = Form1.txtScript.Text & vbNewLine & qtdFinal
-        Return False
+        Return copiou
 
 
     End Function
@@ -384,12 +390,13 @@ select  " & ScriptNovoBanco & " from " & CampoID & ""
 
                 Dim readerII As New System.IO.StreamReader("C:\Taltedex_\Atualizacao\NovoBancoDados\ColunasDasTabelas\" & CampoID & ".txt")
                 Dim line As String = readerII.ReadToEnd()
+                readerII.Close()
                 ScriptNovoBanco = line
 
                 QtdTabeladeletadas += 1
 
-                ' The drop is guarded by the temporary table's existence, not by a check that rows
-                ' were copied.
+                ' The drop is guarded by the temporary table's existence; this step runs only
+                ' when every copy succeeded.
                 Dim strCmdInt As String = "
 declare @TemATabela as int;
 declare @PrecisaCriar as int;
@@ -408,7 +415,7 @@ DROP TABLE " & CampoID & ""
                     drII = CmdII.ExecuteReader
 
                 Catch ex As Exception
-                    MsgBox(ex)
+                    MsgBox(ex.ToString)
                 Finally
                     conII.Dispose()
                 End Try
@@ -465,6 +472,7 @@ DROP TABLE " & CampoID & ""
 
                 Dim readerII As New System.IO.StreamReader("C:\Taltedex_\Atualizacao\NovoBancoDados\ColunasDasTabelas\" & CampoID & ".txt")
                 Dim line As String = readerII.ReadToEnd()
+                readerII.Close()
                 ScriptNovoBanco = line
 
                 QtdTabeladeletadas += 1
@@ -487,7 +495,7 @@ ALTER TABLE " & CampoID & " ADD LogoEmpresa image"
 
                         drII = CmdII.ExecuteReader
                     Catch ex As Exception
-                        MsgBox(ex)
+                        MsgBox(ex.ToString)
                     Finally
                         conII.Dispose()
                     End Try

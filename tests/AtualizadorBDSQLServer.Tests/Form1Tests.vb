@@ -151,7 +151,7 @@ INSERT INTO tblConfiguracaoAcai (Descricao, Definicao, Obs) VALUES ('Tamanho', '
         Dim novo = Pastas.Atualizacao & "\NovoBancoDados\"
         Directory.CreateDirectory(novo & "NovasTabelasBigint")
         Directory.CreateDirectory(novo & "ColunasDasTabelas")
-        File.WriteAllText(Pastas.Atualizacao & "\Tabelas_Banco_Dados.txt", "tblAberturaCaixa" & vbLf & "tblFechamento" & vbLf)
+        File.WriteAllText(Pastas.Atualizacao & "\Tabelas_Banco_Dados.txt", "tblAberturaCaixa" & vbLf & "tblFechamento" & vbLf & "tblSangria" & vbLf)
         File.WriteAllText(novo & "NovasTabelasBigint\tblAberturaCaixa.txt", "CREATE TABLE [dbo].[tblAberturaCaixa](
 	[id] [bigint] IDENTITY(1,1) NOT NULL,
 	[NumeroPcTerminal] [nvarchar](50) NULL,
@@ -160,9 +160,15 @@ INSERT INTO tblConfiguracaoAcai (Descricao, Definicao, Obs) VALUES ('Tamanho', '
         File.WriteAllText(novo & "NovasTabelasBigint\tblFechamento.txt", "CREATE TABLE [dbo].[tblFechamento](
 	[id] [bigint] IDENTITY(1,1) NOT NULL,
 	[Total] [decimal](18, 2) NULL)")
+        ' tblSangria is bigint already, and keeps its rows.
+        File.WriteAllText(novo & "NovasTabelasBigint\tblSangria.txt", "CREATE TABLE [dbo].[tblSangria](
+	[id] [bigint] IDENTITY(1,1) NOT NULL,
+	[Valor] [decimal](18, 2) NULL)")
         Banco.Recriar("COMERCIAL", "CREATE TABLE tblAberturaCaixa(id int IDENTITY(1,1) NOT NULL, NumeroPcTerminal nvarchar(50), QtdVendas int)
 INSERT INTO tblAberturaCaixa (NumeroPcTerminal, QtdVendas) VALUES ('PC1', 3)
-INSERT INTO tblAberturaCaixa (NumeroPcTerminal, QtdVendas) VALUES ('PC2', 5)")
+INSERT INTO tblAberturaCaixa (NumeroPcTerminal, QtdVendas) VALUES ('PC2', 5)
+CREATE TABLE tblSangria(id bigint IDENTITY(1,1) NOT NULL, Valor decimal(18, 2))
+INSERT INTO tblSangria (Valor) VALUES (10)")
         Banco.Conectar("COMERCIAL")
         Using janelas As New Tela()
             Dim form = Abrir()
@@ -175,8 +181,20 @@ INSERT INTO tblAberturaCaixa (NumeroPcTerminal, QtdVendas) VALUES ('PC2', 5)")
             Assert.Contains("Foram atualizados as tabelas", resumo)
             ' The new tblAberturaCaixa has no CodigoCaixa: the CodigoCaixa step adds it.
             Assert.NotNull(Pastas.Coluna("COMERCIAL", "tblAberturaCaixa", "CodigoCaixa"))
+            Assert.Equal(10.0, CDbl(Banco.Valor("COMERCIAL", "SELECT Valor FROM tblSangria")))
             Tela.Clicar(form, "btnExcluirTemporarias")
             Assert.DoesNotContain("Temporario_tblAberturaCaixa", Tabelas("COMERCIAL"))
+        End Using
+
+        ' A copy into the temporary table that fails is shown, and the table keeps its rows.
+        File.WriteAllText(novo & "ColunasDasTabelas\tblAberturaCaixa.txt", "NumeroPcTerminal, QtdVendas, Inexistente")
+        Banco.Recriar("COMERCIAL", "CREATE TABLE tblAberturaCaixa(id int IDENTITY(1,1) NOT NULL, NumeroPcTerminal nvarchar(50), QtdVendas int)
+INSERT INTO tblAberturaCaixa (NumeroPcTerminal, QtdVendas) VALUES ('PC1', 3)")
+        Using janelas As New Tela()
+            Dim form = Abrir()
+            Tela.Clicar(form, "btnAtualizar_Tabelas")
+            Assert.Contains(janelas.Mensagens, Function(m) m.Contains("Invalid column name 'Inexistente'"))
+            Assert.Equal("PC1", Banco.Valor("COMERCIAL", "SELECT NumeroPcTerminal FROM tblAberturaCaixa"))
         End Using
     End Sub
 
