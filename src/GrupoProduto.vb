@@ -258,14 +258,13 @@ select @quantidade as quantidade, @Retorno as Retorno"
         End If
         connectionstring = "server = " & banco_dados.server & ";" & "database = " & banco_dados.database & "; " & "uid = " & banco_dados.uid & "; " & "pwd = " & banco_dados.pwd & ""
         conn.ConnectionString = connectionstring
-        ' The connection is opened outside the Try, so an open failure propagates to the caller
-        ' instead of returning False. Only SqlException is caught below.
-        conn.Open()
+        ' An error opening the connection is shown like one of the CREATE, and returns False.
 
         sql = criarNovaTbl
         Cmd = New SqlCommand(sql, conn)
 
         Try
+            conn.Open()
             Cmd = New SqlCommand(sql, conn)
             Cmd.ExecuteNonQuery()
             Return True

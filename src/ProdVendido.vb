@@ -245,12 +245,11 @@ update tblProdVendido set AcrePorcentagem='0' where AcrePorcentagem is null"
         connectionstring = "server = " & "" & Banco_Dados.server & ";" & "database = " & Banco_Dados.database & "; uid = " & Banco_Dados.uid & "; pwd = " & Banco_Dados.pwd & "" & ""
 
         conn.ConnectionString = connectionstring
-        ' Outside the Try, so an error opening the connection reaches the caller of
-        ' tblProdVendido. Only SqlException is caught below.
-        conn.Open()
+        ' An error opening the connection is shown like one of the CREATE, and returns False.
         sql = criarNovaTbl
         Cmd = New SqlCommand(sql, conn)
         Try
+            conn.Open()
             Cmd = New SqlCommand(sql, conn)
 
             Cmd.ExecuteNonQuery()

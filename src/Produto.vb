@@ -81,15 +81,14 @@ GrupoProduto,MontadoVend,IdUnica,NomePc,DataHoraAtualizacao,CSOSN,
 Usar_Preco_Diferenciado,Codigo_Uniao_Produtos from tblProduto"
 
     ''' <summary>
-    ''' CodigoBarras is nvarchar(50) here but nvarchar(100) in the temporary table. A barcode longer
-    ''' than 50 characters makes the copy back raise a truncation error, and that happens after the
-    ''' old table is already dropped. Origem grows from 50 to 100 characters.
+    ''' CodigoBarras keeps the 100 characters of the temporary table, so every barcode copied there
+    ''' fits on the way back. Origem grows from 50 to 100 characters.
     ''' </summary>
     Dim criarNovaTbl As String = "CREATE TABLE [dbo].[tblProduto](
 	[IdCod] [int] IDENTITY(1,1) NOT NULL,
 	[Cod] [nvarchar](100) NULL,
 	[DescricaoProduto] [nvarchar](50) NULL,
-	[CodigoBarras] [nvarchar](50) NULL,
+	[CodigoBarras] [nvarchar](100) NULL,
 	[TipoProduto] [nvarchar](50) NULL,
 	[MarcaProduto] [nvarchar](50) NULL,
 	[Origem] [nvarchar](100) NULL,
@@ -272,12 +271,11 @@ delete from tblproduto where DescricaoProduto is null"
         connectionstring = "server = " & "" & Banco_Dados.server & ";" & "database = " & Banco_Dados.database & "; uid = " & Banco_Dados.uid & "; pwd = " & Banco_Dados.pwd & "" & ""
 
         conn.ConnectionString = connectionstring
-        ' Open is outside the Try, and only SqlException is caught. Errors raised here go up
-        ' through tblProduto to its caller without a message box.
-        conn.Open()
+        ' An error opening the connection is shown like one of the CREATE, and returns False.
         sql = criarNovaTbl
         Cmd = New SqlCommand(sql, conn)
         Try
+            conn.Open()
             Cmd = New SqlCommand(sql, conn)
 
             Cmd.ExecuteNonQuery()
