@@ -10,9 +10,6 @@ Module AbrirPastasDoSistemaPadrao
             If Local = "" Then Local = "C:\Taltedex_"
             Dim CadastroArquivos As String = "" & Local & "\Atualizacao\ListadePasta.txt"
 
-            'Cria arquivo de texto e adiciona as linhas:
-            Dim sw As New System.IO.StreamWriter(CadastroArquivos)
-
             Dim textoapoio As String = ""
 
             Dim NomeDaPasta As String = "C:\Taltedex_"
@@ -32,6 +29,9 @@ Module AbrirPastasDoSistemaPadrao
                 End If
             Next
 
+            'Cria arquivo de texto e adiciona as linhas (once the folders were listed, so a failed
+            'listing leaves no open file):
+            Dim sw As New System.IO.StreamWriter(CadastroArquivos)
             sw.WriteLine(textoapoio) 'Inclui linha ao arquivo
             sw.Close() 'fecha arquivo
 

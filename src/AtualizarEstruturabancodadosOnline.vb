@@ -31,6 +31,7 @@ order by name")
                 dat.Fill(ds, "SYSOBJECTS")
                 conexao.Close()
             Catch ex As Exception
+                conexao.Close()
                 MsgBox("Erro 1: " & ex.ToString)
                 FormBancoOnline.txtErro.Text += vbNewLine & vbNewLine & ex.ToString
                 ' Without the table list there is nothing to process, so the run stops here.
@@ -73,7 +74,8 @@ order by name")
                     Conn_Acesso.Close()
                 Catch ex As Exception
                     ' A failure here leaves the named table absent, so the Rows access below
-                    ' throws and the outer Catch ends the whole run.
+                    ' throws and the outer Catch ends the whole run, with the connection closed.
+                    Conn_Acesso.Close()
                     FormBancoOnline.txtErro.Text += vbNewLine & vbNewLine & ex.ToString
                 End Try
 
@@ -135,8 +137,8 @@ order by name")
                 tamanho_coluna = "(max)"
             Else
                 ' nvarchar uses 2 bytes per character, so bytes are halved, e.g. 100 becomes
-                ' "(50)". The length is only used for nvarchar.
-                tamanho_coluna = "(" & quantidade / 2 & ")"
+                ' "(50)"; varchar uses one. The length is only used for these two.
+                tamanho_coluna = "(" & If(tipo_dado = "nvarchar", quantidade / 2, quantidade) & ")"
             End If
 
             If tipo_dado = "datetime2" Then tipo_campo = tipo_dado
@@ -157,6 +159,7 @@ order by name")
                     tipo_campo = tipo_campo & "(20)"
                 End If
             End If
+            If tipo_dado = "varchar" Then tipo_campo = " " & tipo_dado & " " & tamanho_coluna & ""
 
         Catch ex As Exception
             FormBancoOnline.txtErro.Text += vbNewLine & vbNewLine & ex.ToString

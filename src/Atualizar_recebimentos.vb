@@ -29,9 +29,11 @@ Module Atualizar_recebimentos
             conn_Fechamento_caixa.Open()
             dat.SelectCommand = cmd_Vale
             dat.Fill(ds, "tblvalefuncionario")
-            conn_Fechamento_caixa.Close()
         Catch ex As Exception
             MessageBox.Show("Erro. Em buscar vale de funcionario.", "", MessageBoxButtons.OK)
+            Return False
+        Finally
+            conn_Fechamento_caixa.Close()
         End Try
 
         If ds.Tables("tblvalefuncionario").Rows.Count > 0 Then

@@ -58,11 +58,11 @@ Module CriarbancodadosOnline
         Dim nomecolunaCerta As String = CStr(tipo_dado)
         Try
             ' sys.columns.max_length is -1 for max types; otherwise it counts bytes. nvarchar
-            ' stores two bytes per character, so 100 bytes becomes "(50)".
+            ' stores two bytes per character, so 100 bytes becomes "(50)"; varchar one.
             If quantidade = "-1" Then
                 novaquantidade = "(max)"
             Else
-                novaquantidade = "(" & (quantidade / 2) & ")"
+                novaquantidade = "(" & If(tipo_dado = "nvarchar", quantidade / 2, quantidade) & ")"
             End If
 
             If tipo_dado = "datetime2" Then nomecolunaCerta = tipo_dado
@@ -86,6 +86,7 @@ Module CriarbancodadosOnline
                     nomecolunaCerta = nomecolunaCerta + "(20)"
                 End If
             End If
+            If tipo_dado = "varchar" Then nomecolunaCerta = " " & tipo_dado & " " & novaquantidade & ""
 
         Catch ex As Exception
             FormBancoOnline.txtErro.Text = FormBancoOnline.txtErro.Text & vbNewLine & vbNewLine & ex.ToString()
@@ -229,7 +230,8 @@ id int NOT NULL auto_increment,"
                     conn1.Close()
                 Catch ex As Exception
                     ' If the column query fails, the error is logged and the script is still built
-                    ' and sent with only the id column.
+                    ' and sent with only the id column; the connection is closed for the next table.
+                    conn1.Close()
                     FormBancoOnline.txtErro.Text = FormBancoOnline.txtErro.Text & vbNewLine & vbNewLine & ex.ToString()
                 End Try
 

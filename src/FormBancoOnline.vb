@@ -42,8 +42,7 @@ Public Class FormBancoOnline
     End Sub
 
     ''' <summary>
-    ''' The Finally block ends the wait indicator even if saving fails. Save errors are swallowed,
-    ''' so nothing tells the user the settings were not stored.
+    ''' The Finally block ends the wait indicator even if saving fails; a save error is shown.
     ''' </summary>
     Private Sub btnGravar_Click(sender As Object, e As EventArgs) Handles btnGravar.Click
         Try
@@ -61,7 +60,7 @@ Public Class FormBancoOnline
                 My.Settings.SenhaServidorFtp = Me.txtSenhaServidorFtp.Text
                 My.Settings.Save()
             Catch ex As Exception
-
+                MsgBox("Não foi possível gravar as configurações: " & ex.Message)
             End Try
         Finally
             Aguarde_Em_Andamento.Finalizar_espera()
@@ -113,6 +112,8 @@ Public Class FormBancoOnline
             request.Method = "HEAD"
             response = TryCast(request.GetResponse(), HttpWebResponse)
             status = (response.StatusCode = HttpStatusCode.OK)
+            ' Closed, so its connection goes back for the next test.
+            response.Close()
         Catch
             status = False
         End Try
@@ -130,6 +131,7 @@ Public Class FormBancoOnline
                 Dim stream = wc.OpenRead(url)
                 If stream IsNot Nothing Then
                     existe = True
+                    stream.Close()
                 Else
                     existe = False
                 End If
@@ -150,7 +152,7 @@ Public Class FormBancoOnline
                 Aguarde_Em_Andamento.Iniciar_Espera()
                 CriarbancodadosOnline.Salvar_Estruturas_Tabelas()
             Catch ex As Exception
-
+                txtErro.Text = txtErro.Text & vbNewLine & vbNewLine & ex.ToString()
             End Try
         Finally
             Aguarde_Em_Andamento.Finalizar_espera()
@@ -171,7 +173,7 @@ Public Class FormBancoOnline
                 Aguarde_Em_Andamento.Iniciar_Espera()
                 AtualizarEstruturabancodadosOnline.Adicionar_Estruturas_Tabelas()
             Catch ex As Exception
-
+                txtErro.Text = txtErro.Text & vbNewLine & vbNewLine & ex.ToString()
             End Try
         Finally
             Aguarde_Em_Andamento.Finalizar_espera()

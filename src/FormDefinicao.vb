@@ -25,25 +25,22 @@ Public Class FormDefinicao
     Private Sub btnSim_Click(sender As Object, e As EventArgs) Handles btnSim.Click
         ' The value goes into the text box first because AlterarConfiguracao saves from there.
         txtConfiguracao.Text = "Sim"
-        AlterarConfiguracao()
-        Sair()
+        If AlterarConfiguracao() Then Sair()
     End Sub
 
     Private Sub btnNao_Click(sender As Object, e As EventArgs) Handles btnNao.Click
         txtConfiguracao.Text = "Nao"
-        AlterarConfiguracao()
-        Sair()
+        If AlterarConfiguracao() Then Sair()
     End Sub
 
     Private Sub btnOK_Click(sender As Object, e As EventArgs) Handles btnOK.Click
-        AlterarConfiguracao()
-        Sair()
+        If AlterarConfiguracao() Then Sair()
     End Sub
 
     Private Function AlterarConfiguracao() As Boolean
 
-        ' An empty value skips the save and reports success, and the callers still close the
-        ' dialog.
+        ' An empty value skips the save and reports success, and the callers close the dialog; a
+        ' failed save keeps it open with the user's value.
         If txtConfiguracao.Text <> "" Then
 
             strCmdAlterar = "UPDATE tblConfiguracaoGeral  SET Definicao = @Definicao WHERE descricao = @Descricao"

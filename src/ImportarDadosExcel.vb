@@ -45,11 +45,11 @@ Module ImportarDadosExcel
                 ' the extension, is the version. A name shorter than 14 characters throws here,
                 ' and the outer Catch ends the whole listing.
                 Dim Estado = ArquivoNome.Substring(12, 2)
-                NomeArquivoSalvar = ArquivoNome.Remove(0, 14)
-                NomeArquivoSalvar = NomeArquivoSalvar.Replace(".csv", "").Replace(".CSV", "")
                 ' Only files for the configured company state are loaded; the comparison ignores
                 ' case.
                 If My.Settings.EstEmpresa.ToUpper = Estado.ToUpper Then
+                    NomeArquivoSalvar = ArquivoNome.Remove(0, 14)
+                    NomeArquivoSalvar = NomeArquivoSalvar.Replace(".csv", "").Replace(".CSV", "")
                     ' A version and state pair already in tblIBPT is skipped, so reruns do not
                     ' duplicate rows.
                     If ConsultarTabelaIBPTExiste(NomeArquivoSalvar, Estado) Then
@@ -65,10 +65,9 @@ Module ImportarDadosExcel
                     Cont += 1
                 End If
             Next
-            ' NomeArquivoSalvar is set before the state check, so it holds the version of the last
-            ' file GetFiles listed, whatever its state. The delete then removes every other
-            ' version. It runs after the inserts, so rows just loaded survive when their version
-            ' matches.
+            ' NomeArquivoSalvar holds the version of the last company-state file GetFiles listed,
+            ' the newest in name order. The delete then removes every other version and state. It
+            ' runs after the inserts, so rows just loaded survive.
             If NomeArquivoSalvar <> "" Then
                 Call ExcluirConteudoTabela("IBPT", NomeArquivoSalvar)
             End If
@@ -78,7 +77,8 @@ Module ImportarDadosExcel
     End Sub
 
     ''' <summary>
-    ''' Returns True only when tblIBPT already has rows for this version and state.
+    ''' Returns True when tblIBPT already has rows for this version and state, or when that
+    ''' cannot be read.
     ''' </summary>
     Private Function ConsultarTabelaIBPTExiste(Versao, Estado)
         Try
@@ -105,9 +105,10 @@ Module ImportarDadosExcel
                 DA.Fill(ds, "tblIBPT")
                 con.Close()
             Catch ex As Exception
-                ' Any connection or query failure answers False, so the file counts as not loaded
-                ' and is imported again.
-                Return False
+                ' Any connection or query failure answers True, so the file is not imported a
+                ' second time on a failed check; the next run checks again.
+                con.Dispose()
+                Return True
             End Try
 
             Dim ArquivoImportado As New ListViewItem
@@ -154,10 +155,10 @@ Module ImportarDadosExcel
                 ' keeps a leading backslash, which is removed further down before the path is
                 ' rebuilt.
                 Dim ArquivoNome As String = Replace(ArquivoCaminho, PastaImportacao, "")
-                NomeArquivo = Replace(ArquivoNome, ".csv", "")
-                Dim ArquivoNomeExe = Replace(ArquivoCaminho, ".csv", "")
+                NomeArquivo = Replace(ArquivoNome, ".csv", "", Compare:=CompareMethod.Text)
+                Dim ArquivoNomeExe = Replace(ArquivoCaminho, ".csv", "", Compare:=CompareMethod.Text)
 
-                ' Force-ends any process whose image name is this file's path with .exe in place
+                ' Force-ends any process whose image name is this file's name with .exe in place
                 ' of .csv, and waits for taskkill to exit before the file is read. When nothing
                 ' matches, taskkill only reports it and the loop goes on.
                 Call KillExecultavel(ArquivoNomeExe)
@@ -173,8 +174,8 @@ Module ImportarDadosExcel
                 Dim NomeArquivo As String = ""
 
                 Dim ArquivoNome As String = Replace(ArquivoCaminho, PastaImportacao, "")
-                NomeArquivo = Replace(ArquivoNome, ".csv", "")
-                Dim ArquivoNomeExe = Replace(ArquivoCaminho, ".csv", "")
+                NomeArquivo = Replace(ArquivoNome, ".csv", "", Compare:=CompareMethod.Text)
+                Dim ArquivoNomeExe = Replace(ArquivoCaminho, ".csv", "", Compare:=CompareMethod.Text)
 
                 Call KillExecultavel(ArquivoNomeExe)
 
@@ -189,8 +190,8 @@ Module ImportarDadosExcel
                 Dim NomeArquivo As String = ""
 
                 Dim ArquivoNome As String = Replace(ArquivoCaminho, PastaImportacao, "")
-                NomeArquivo = Replace(ArquivoNome, ".csv", "")
-                Dim ArquivoNomeExe = Replace(ArquivoCaminho, ".csv", "")
+                NomeArquivo = Replace(ArquivoNome, ".csv", "", Compare:=CompareMethod.Text)
+                Dim ArquivoNomeExe = Replace(ArquivoCaminho, ".csv", "", Compare:=CompareMethod.Text)
 
                 Call KillExecultavel(ArquivoNomeExe)
 
@@ -220,8 +221,8 @@ Module ImportarDadosExcel
             For Each ArquivoCaminho As String In Files
 
                 Dim ArquivoNome As String = Replace(ArquivoCaminho, "" & pasta & "", "")
-                NomeArquivo = Replace(ArquivoNome, ".csv", "")
-                Dim ArquivoNomeExe = Replace(ArquivoCaminho, ".csv", "")
+                NomeArquivo = Replace(ArquivoNome, ".csv", "", Compare:=CompareMethod.Text)
+                Dim ArquivoNomeExe = Replace(ArquivoCaminho, ".csv", "", Compare:=CompareMethod.Text)
                 Call KillExecultavel(ArquivoNomeExe)
                 NomeArquivo = NomeArquivo.Replace("\", "")
             Next
@@ -233,13 +234,15 @@ Module ImportarDadosExcel
     End Function
 
     Public Sub KillExecultavel(Execultavel)
-        ' The quotes keep an image name with spaces as a single argument.
-        Dim psi As ProcessStartInfo = New ProcessStartInfo("taskkill", "/F /IM """ & Execultavel & ".exe""")
+        ' The image name is the file name alone, as taskkill matches it; the quotes keep a name
+        ' with spaces as a single argument.
+        Dim psi As ProcessStartInfo = New ProcessStartInfo("taskkill", "/F /IM """ & Path.GetFileName(Execultavel) & ".exe""")
         psi.WindowStyle = ProcessWindowStyle.Hidden
         Dim p As Process = New Process()
         p.StartInfo = psi
         p.Start()
         p.WaitForExit()
+        p.Dispose()
     End Sub
 
     Private Sub ImportarExcel_csc(PastaArquivo, Arquivo)

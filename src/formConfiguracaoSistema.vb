@@ -74,7 +74,9 @@ Public Class formConfiguracaoSistema
                 con.Close()
 
             Catch ex As Exception
+                con.Close()
                 MessageBox.Show("Erro", "", MessageBoxButtons.OK)
+                Return False
             End Try
             'processar informaçoes no listview
             Dim x As Integer = 0
@@ -109,10 +111,9 @@ Public Class formConfiguracaoSistema
 
     End Sub
     Private Function AlterarConfiguracao() As Boolean
-        ' With no entry loaded this returns True, so the caller still shows the success message
-        ' and clears the fields without writing anything.
+        ' With no entry loaded nothing is written, so there is no success to show.
         If txtDescricao.Text = "" Then
-            Return True
+            Return False
         Else
 
             ' Matches on description, not id, so every row sharing this description receives the
@@ -173,7 +174,7 @@ Public Class formConfiguracaoSistema
                 If dr.Read() Then
                     txtDescricao.Text = dr("Descricao").ToString
                     txtDefinicao.Text = dr("definicao").ToString
-                    txtObs.Text = (dr("Obs"))
+                    txtObs.Text = dr("Obs").ToString
                     Return True
                 ElseIf Not dr.HasRows Then
                     Dim resposta = MsgBox("Falha ao carregar Configurações Gerais do Sistema... erro 01", vbInformation, "Usuário Não Encontrado")
@@ -227,7 +228,7 @@ Public Class formConfiguracaoSistema
 
         If lstConfiguracao.Items.Count > 0 Then
             Dim i As Integer, x As Short
-            Dim datahj As Date = Now.ToString("dd/MM/yyyy")
+            Dim datahj As Date = Today
             Dim horaAgora As Date = TimeString()
             Dim lstView1(1) As String
             Dim id As String, descricao As String
@@ -257,7 +258,7 @@ Public Class formConfiguracaoSistema
                     If dr.Read() Then
                         FormDefinicao.lblConfiguracao.Text = dr("Descricao").ToString
                         FormDefinicao.txtConfiguracao.Text = dr("definicao").ToString
-                        FormDefinicao.txtObservacao.Text = (dr("Obs"))
+                        FormDefinicao.txtObservacao.Text = dr("Obs").ToString
 
                         ' ShowDialog blocks, so the loop waits for each dialog to close before
                         ' loading the next row; the same FormDefinicao instance is refilled every

@@ -81,13 +81,16 @@ Public Class BancoOnlineTests
                     janelas.Ao(Of FormBancoOnline)(Sub(f)
                                                         Tela.Controle(Of TextBox)(f, "txtPastaPrincipalLink").Text = caso.Item1
                                                         Tela.Controle(Of CheckBox)(f, "chkWebClient").Checked = caso.Item2
-                                                        Tela.Clicar(f, "btnTestar")
+                                                        ' Pressed again and again, each test still gets its answer.
+                                                        For vez = 1 To 3
+                                                            Tela.Clicar(f, "btnTestar")
+                                                        Next
                                                         Tela.Clicar(f, "Button3")
                                                     End Sub)
                     Dim form = Programa.Forms.Form1
                     form.Show()
                     Tela.Clicar(form, "btnBancoOnline")
-                    respostas.Add(janelas.Mensagens.Last().Trim())
+                    respostas.Add(String.Join("|", janelas.Mensagens.Skip(janelas.Mensagens.Count - 3).Select(Function(m) m.Trim()).Distinct()))
                 End Using
             Next
         Finally
@@ -101,7 +104,7 @@ Public Class BancoOnlineTests
     Public Sub Cria_a_estrutura_online_e_depois_acrescenta_as_colunas_novas()
         ' No folder list, or opening the maintenance form would add its tables to COMERCIAL.
         Pastas.Limpar()
-        Banco.Recriar("COMERCIAL", "CREATE TABLE tblCadastroCaixa(id int IDENTITY(1,1) NOT NULL, NumCadCaixa nvarchar(50), Valor decimal(18, 2), Obs nvarchar(max))
+        Banco.Recriar("COMERCIAL", "CREATE TABLE tblCadastroCaixa(id int IDENTITY(1,1) NOT NULL, NumCadCaixa nvarchar(50), Valor decimal(18, 2), Obs nvarchar(max), Serie varchar(30))
 CREATE TABLE tblCortesia(id int IDENTITY(1,1) NOT NULL, NomeCliente nvarchar(100), Data datetime)")
         Banco.Conectar("COMERCIAL")
         For Each t In {"tblCadastroCaixa", "tblCortesia"}
@@ -119,15 +122,16 @@ CREATE TABLE tblCortesia(id int IDENTITY(1,1) NOT NULL, NomeCliente nvarchar(100
         Assert.Equal("", erros.Trim())
         Dim colunas = Function(t As String) Online("SELECT COLUMN_NAME, COLUMN_TYPE, EXTRA FROM information_schema.COLUMNS WHERE TABLE_SCHEMA = 'online' AND TABLE_NAME = '" & t & "' ORDER BY ORDINAL_POSITION").
             Rows.Cast(Of DataRow).Select(Function(r) String.Join(" ", r.ItemArray).Trim())
-        Assert.Equal({"id int(11) auto_increment", "NumCadCaixa varchar(50)", "Valor decimal(18,2)", "Obs text"}, colunas("tblCadastroCaixa"))
+        Assert.Equal({"id int(11) auto_increment", "NumCadCaixa varchar(50)", "Valor decimal(18,2)", "Obs text", "Serie varchar(30)"}, colunas("tblCadastroCaixa"))
         Assert.Equal({"id int(11) auto_increment", "NomeCliente varchar(100)", "Data datetime"}, colunas("tblCortesia"))
 
-        Banco.Executar("COMERCIAL", "ALTER TABLE tblCortesia ADD Telefone nvarchar(20)")
+        Banco.Executar("COMERCIAL", "ALTER TABLE tblCortesia ADD Telefone nvarchar(20)
+ALTER TABLE tblCortesia ADD Email varchar(60)")
         NaTelaOnline(Sub(f)
                          Tela.Clicar(f, "btnAtualizarEstrutura")
                          erros = Tela.Controle(Of TextBox)(f, "txtErro").Text
                      End Sub)
-        Assert.Equal("Telefone varchar(20)", colunas("tblCortesia").Last())
+        Assert.Equal({"Telefone varchar(20)", "Email varchar(60)"}, colunas("tblCortesia").Skip(3))
         Assert.Contains("Duplicate column name 'NomeCliente'", erros)
     End Sub
 End Class

@@ -32,6 +32,14 @@ INSERT INTO tblConfiguracaoGeral (Descricao, Definicao, Obs) VALUES ('UsarTef', 
             Assert.Equal("Nao", Definicao("UsarBalanca"))
             Assert.Equal("", Tela.Controle(Of TextBox)(form, "txtDescricao").Text)
         End Using
+        ' A list that cannot be read shows the error and stays empty.
+        Banco_Dados.pwd = "errada"
+        Using janelas As New Tela()
+            Dim form = Programa.Forms.formConfiguracaoSistema
+            form.listaConfiguracao("UsarBalanca")
+            Assert.Equal("Erro", janelas.Texto)
+            Assert.Empty(Tela.Controle(Of ListView)(form, "lstConfiguracao").Items)
+        End Using
     End Sub
 
     <Fact>

@@ -39,8 +39,9 @@ INSERT INTO tblCFOP (CODIGO) VALUES ('1102')")
         Pastas.Limpar()
         Banco.Recriar("COMERCIAL", "referencia.sql")
         Banco.Conectar("COMERCIAL")
-        ' Written newer first; the program keeps the version of the file listed last, as NTFS lists them.
-        For Each tabela In {"SP26.3.A", "SP26.2.B", "RJ26.2.B"}
+        ' Written newer first; the program keeps the version of the company-state file listed last,
+        ' as NTFS lists them, and another state's file listed after it changes nothing.
+        For Each tabela In {"SP26.3.A", "SP26.2.B", "RJ26.2.B", "TO26.2.B"}
             File.WriteAllText(Application.StartupPath & "\Importar\IBPT\TabelaIBPTax" & tabela & ".csv",
                               "codigo;ex;tipo;descricao;nacionalfederal;importadosfederal;estadual;municipal;vigenciainicio;vigenciafim;chave;versao;fonte" & vbLf &
                               "01012100;;0;Cavalos;13.45;15.45;18.00;0.00;01/01/2026;30/06/2026;A1B2C3;" & tabela.Substring(2) & ";IBPT" & vbLf)
