@@ -406,6 +406,9 @@ order by name"
     ''' Export order: the table name list, then the table scripts, then the column files.
     ''' </summary>
     Private Sub btnSalvar_Nome_tabelas_Click(sender As Object, e As EventArgs) Handles btnSalvar_Nome_tabelas.Click
+        ' The table scripts read the saved connection, so the one on the form is saved first, as
+        ' the IBPT button does; the list and the columns read Banco_Dados.
+        ConfiguracaoConexao()
         Aguarde_Em_Andamento.Iniciar_Espera()
         Situacao = "."
         Salvat_txt_Analise_financeiro()

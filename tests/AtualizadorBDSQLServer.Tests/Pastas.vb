@@ -24,11 +24,12 @@ Friend Module Pastas
     End Sub
 
     ''' <summary>
-    ''' Exports a database's structure with the maintenance form's "Salvar Estrutura tabela"; gives
-    ''' the messages shown meanwhile.
+    ''' Exports a database's structure with the maintenance form's "Salvar Estrutura tabela", the
+    ''' database chosen in its box while the start form's saved one is COMERCIAL; gives the
+    ''' messages shown meanwhile.
     ''' </summary>
     Public Function Exportar(nomeBanco As String) As String()
-        Banco.Conectar(nomeBanco)
+        Banco.Conectar("COMERCIAL")
         Using janelas As New Tela()
             Dim form = Programa.Forms.Form1
             form.Show()
