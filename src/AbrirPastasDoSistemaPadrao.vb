@@ -29,8 +29,8 @@ Module AbrirPastasDoSistemaPadrao
                 End If
             Next
 
-            'Cria arquivo de texto e adiciona as linhas (once the folders were listed, so a failed
-            'listing leaves no open file):
+            ' Opened once the folders were listed, so a failed listing leaves no file open.
+            'Cria arquivo de texto e adiciona as linhas:
             Dim sw As New System.IO.StreamWriter(CadastroArquivos)
             sw.WriteLine(textoapoio) 'Inclui linha ao arquivo
             sw.Close() 'fecha arquivo
