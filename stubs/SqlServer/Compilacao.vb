@@ -39,11 +39,12 @@ Public Class Compilacao
     Private Shared Function Verificar(unidade As TSqlFragment, colunasDe As Func(Of String, List(Of String))) As ColumnReferenceExpression
         Dim tabelas As New Referencias()
         unidade.Accept(tabelas)
+        If tabelas.Outras Then Return Nothing
         Dim apelidos = tabelas.Nomeadas.Where(Function(n) n.Alias IsNot Nothing).Select(Function(n) n.Alias.Value).ToHashSet(StringComparer.OrdinalIgnoreCase)
         For Each n In tabelas.Nomeadas
             Dim o = n.SchemaObject
             If n.Alias Is Nothing AndAlso o.SchemaIdentifier Is Nothing AndAlso apelidos.Contains(o.BaseIdentifier.Value) Then Continue For
-            If tabelas.Outras OrElse o.DatabaseIdentifier IsNot Nothing OrElse
+            If o.DatabaseIdentifier IsNot Nothing OrElse
                (o.SchemaIdentifier IsNot Nothing AndAlso Not o.SchemaIdentifier.Value.Equals("dbo", StringComparison.OrdinalIgnoreCase)) OrElse
                colunasDe(o.BaseIdentifier.Value) Is Nothing Then Return Nothing
         Next
