@@ -181,14 +181,15 @@ Public Class formConfiguracaoSistema
                     Return False
                 End If
             Catch ex As Exception
+                MsgBox("Falha ao carregar Configurações Gerais do Sistema... erro 02:" & vbNewLine & ex.ToString, vbInformation, "Erro ao Conectar")
+                Return False
             Finally
                 con.Dispose()
                 con.Dispose()
             End Try
 
         End If
-        ' Also reached when nothing is selected or when the query throws, so True does not mean
-        ' the fields were filled.
+        ' Also reached when nothing is selected, so True does not mean the fields were filled.
         Return True
     End Function
     Private Sub lstConfiguracao_DoubleClick(sender As Object, e As EventArgs) Handles lstConfiguracao.DoubleClick
@@ -266,6 +267,7 @@ Public Class formConfiguracaoSistema
                         FormDefinicao.ShowDialog()
                     End If
                 Catch ex As Exception
+                    MsgBox("Falha ao carregar Configurações Gerais do Sistema... erro 02:" & vbNewLine & ex.ToString, vbInformation, "Erro ao Conectar")
                 Finally
                     con.Dispose()
                     con.Dispose()
