@@ -572,8 +572,7 @@ order by name"
             StrColuna = subItemArray(1)
 
             Dim NomeDoArquivo As String = ""
-            ' VB names are case-insensitive, so the folderBD used below is this FolderBD.
-            Dim FolderBD As String = "C:\Taltedex_\Atualizacao\Colunas_das_Tabelas\" & StrColuna & ""
+            Dim folderBD As String = "C:\Taltedex_\Atualizacao\Colunas_das_Tabelas\" & StrColuna & ""
             Dim direitorio As New DirectoryInfo(folderBD)
             Dim arquivos As FileInfo
             For Each arquivos In direitorio.GetFiles("*.txt")
@@ -747,7 +746,7 @@ order by name"
             StrColuna = subItemArray(1)
 
             Dim NomeDoArquivo As String = ""
-            Dim FolderBD As String = "C:\Taltedex_\Atualizacao\Colunas_das_Tabelas\" & StrColuna & ""
+            Dim folderBD As String = "C:\Taltedex_\Atualizacao\Colunas_das_Tabelas\" & StrColuna & ""
             Dim direitorio As New DirectoryInfo(folderBD)
             Dim arquivos As FileInfo
             For Each arquivos In direitorio.GetFiles("*.txt")

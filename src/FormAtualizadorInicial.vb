@@ -136,17 +136,17 @@ Public Class FormAtualizadorInicial
 
         Dim strCmdSalvar As String = strCmd
 
-        ' Con is the class field con, because VB names ignore case. Every method here reassigns
-        ' that one shared connection, so calls must stay sequential.
-        Con = New SqlConnection(strCon)
-        Cmd = New SqlCommand(strCmdSalvar, Con)
+        ' Every method here reassigns the one shared connection con, so calls must stay
+        ' sequential.
+        con = New SqlConnection(strCon)
+        Cmd = New SqlCommand(strCmdSalvar, con)
 
         Try
-            Con.Open()
+            con.Open()
             Cmd.ExecuteNonQuery()
         Catch ex As Exception
         Finally
-            Con.Dispose()
+            con.Dispose()
             Cmd.Dispose()
         End Try
 
@@ -339,20 +339,20 @@ Public Class FormAtualizadorInicial
         strCmd2 = strCmd
         Dim strCmdSalvar2 As String = strCmd2
 
-        Con = New SqlConnection(strCon2)
-        Cmd = New SqlCommand(strCmdSalvar2, Con)
+        con = New SqlConnection(strCon2)
+        Cmd = New SqlCommand(strCmdSalvar2, con)
         Cmd.Parameters.AddWithValue("@Descricao", Descricao)
         Cmd.Parameters.AddWithValue("@Definicao", Definicao)
         Cmd.Parameters.AddWithValue("@Obs", Obs)
         Try
-            Con.Open()
+            con.Open()
             Cmd.ExecuteNonQuery()
             Return True
         Catch ex As Exception
             Dim Mensgaem As String = "Não foi possivel conectar ao banco de dados, erro:" & vbNewLine & ex.ToString & "!"
             txtBancoDados.Text += Mensgaem & vbNewLine
         Finally
-            Con.Dispose()
+            con.Dispose()
             Cmd.Dispose()
         End Try
 
@@ -418,19 +418,19 @@ update tblCortesia set  NomeCliente = '' where NomeCliente is null
 "
         strCmdSalvar = strCmd2
 
-        Con = New SqlConnection(strCon2)
-        Cmd = New SqlCommand(strCmdSalvar, Con)
+        con = New SqlConnection(strCon2)
+        Cmd = New SqlCommand(strCmdSalvar, con)
         Try
-            Con.Open()
+            con.Open()
             ' The column script first, in a batch of its own.
-            Call New SqlCommand(strcmd, Con).ExecuteNonQuery()
+            Call New SqlCommand(strcmd, con).ExecuteNonQuery()
             Cmd.ExecuteNonQuery()
             Return True
         Catch ex As Exception
             Dim Mensgaem As String = "Não foi possivel conectar ao banco de dados, erro:" & vbNewLine & ex.ToString & "!"
             txtBancoDados.Text += Mensgaem & vbNewLine
         Finally
-            Con.Dispose()
+            con.Dispose()
             Cmd.Dispose()
         End Try
 
@@ -449,17 +449,17 @@ update tblCortesia set  NomeCliente = '' where NomeCliente is null
         strCmd2 = strCmd
         Dim strCmdSalvar2 As String = strCmd2
 
-        Con = New SqlConnection(strCon2)
-        Cmd = New SqlCommand(strCmdSalvar2, Con)
+        con = New SqlConnection(strCon2)
+        Cmd = New SqlCommand(strCmdSalvar2, con)
         Try
-            Con.Open()
+            con.Open()
             Cmd.ExecuteNonQuery()
             Return True
         Catch ex As Exception
             Dim Mensgaem As String = "Não foi possivel conectar ao banco de dados, erro:" & vbNewLine & ex.ToString & "!"
             txtBancoDados.Text += Mensgaem & vbNewLine
         Finally
-            Con.Dispose()
+            con.Dispose()
             Cmd.Dispose()
         End Try
 
@@ -482,17 +482,17 @@ update tblCortesia set  NomeCliente = '' where NomeCliente is null
         strCmd2 = strCmd
         Dim strCmdSalvar2 As String = strCmd2
 
-        Con = New SqlConnection(strCon2)
-        Cmd = New SqlCommand(strCmdSalvar2, Con)
+        con = New SqlConnection(strCon2)
+        Cmd = New SqlCommand(strCmdSalvar2, con)
         Try
-            Con.Open()
+            con.Open()
             Cmd.ExecuteNonQuery()
             Return True
         Catch ex As Exception
             Dim Mensgaem As String = "Não foi possivel conectar ao banco de dados, erro:" & vbNewLine & ex.ToString & "!"
             txtBancoDados.Text += Mensgaem & vbNewLine
         Finally
-            Con.Dispose()
+            con.Dispose()
             Cmd.Dispose()
         End Try
 
@@ -714,12 +714,12 @@ update tblCortesia set  NomeCliente = '' where NomeCliente is null
         Dim strCmd As String
         strCmd = "SELECT name FROM sys.columns WHERE object_id = object_id(@tabela)"
         Dim nome_coluna As String = ""
-        Con = New SqlConnection(strCon)
-        Cmd = New SqlCommand(strCmd, Con)
+        con = New SqlConnection(strCon)
+        Cmd = New SqlCommand(strCmd, con)
         Cmd.Parameters.AddWithValue("@tabela", tabela)
 
         Try
-            Con.Open()
+            con.Open()
             dr = Cmd.ExecuteReader
 
             If dr.Read Then
@@ -733,8 +733,8 @@ update tblCortesia set  NomeCliente = '' where NomeCliente is null
             MsgBox("Não foi possível consultar primeira coluna, erro:" & vbNewLine & ex.ToString, MsgBoxStyle.Information, "Erro ao Conectar")
             Return nome_coluna
         Finally
-            Con.Dispose()
-            Con.Dispose()
+            con.Dispose()
+            con.Dispose()
         End Try
 
         Return nome_coluna
@@ -760,17 +760,17 @@ update tblCortesia set  NomeCliente = '' where NomeCliente is null
         strCmd2 = strCmd
         Dim strCmdSalvar2 As String = strCmd2
 
-        Con = New SqlConnection(strCon2)
-        Cmd = New SqlCommand(strCmdSalvar2, Con)
+        con = New SqlConnection(strCon2)
+        Cmd = New SqlCommand(strCmdSalvar2, con)
         Try
-            Con.Open()
+            con.Open()
             Cmd.ExecuteNonQuery()
             Return True
         Catch ex As Exception
             Dim Mensgaem As String = "update " & tabela & " set " & coluna & " = provisorio_" & coluna & " 
         where " & primeiraColuna & " = " & primeiraColuna & ".erro:  " & vbNewLine & ex.ToString & "!"
         Finally
-            Con.Dispose()
+            con.Dispose()
             Cmd.Dispose()
         End Try
 
@@ -786,17 +786,17 @@ update tblCortesia set  NomeCliente = '' where NomeCliente is null
         strCmd2 = strCmd
         Dim strCmdSalvar2 As String = strCmd2
 
-        Con = New SqlConnection(strCon2)
-        Cmd = New SqlCommand(strCmdSalvar2, Con)
+        con = New SqlConnection(strCon2)
+        Cmd = New SqlCommand(strCmdSalvar2, con)
         Try
-            Con.Open()
+            con.Open()
             Cmd.ExecuteNonQuery()
             Return True
         Catch ex As Exception
             Dim Mensgaem As String = "Não foi possivel conectar ao banco de dados, erro:" & vbNewLine & ex.ToString & "!"
             txtBancoDados.Text += Mensgaem & vbNewLine
         Finally
-            Con.Dispose()
+            con.Dispose()
             Cmd.Dispose()
         End Try
 
@@ -815,17 +815,17 @@ update tblCortesia set  NomeCliente = '' where NomeCliente is null
         strCmd2 = strCmd
         Dim strCmdSalvar2 As String = strCmd2
 
-        Con = New SqlConnection(strCon2)
-        Cmd = New SqlCommand(strCmdSalvar2, Con)
+        con = New SqlConnection(strCon2)
+        Cmd = New SqlCommand(strCmdSalvar2, con)
         Try
-            Con.Open()
+            con.Open()
             Cmd.ExecuteNonQuery()
             Return True
         Catch ex As Exception
             Dim Mensgaem As String = "update " & tabela & " set provisorio_" & coluna & " = " & coluna & " 
         where " & primeiraColuna & "=" & primeiraColuna & ". " & vbNewLine & ex.ToString & "!"
         Finally
-            Con.Dispose()
+            con.Dispose()
             Cmd.Dispose()
         End Try
 
@@ -889,16 +889,16 @@ update tblCortesia set  NomeCliente = '' where NomeCliente is null
         strCmd2 = strCmd
         Dim strCmdSalvar2 As String = strCmd2
 
-        Con = New SqlConnection(strCon2)
-        Cmd = New SqlCommand(strCmdSalvar2, Con)
+        con = New SqlConnection(strCon2)
+        Cmd = New SqlCommand(strCmdSalvar2, con)
         Try
-            Con.Open()
+            con.Open()
             Cmd.ExecuteNonQuery()
             Return True
         Catch ex As Exception
             Dim Mensgaem As String = "Não foi possivel conectar ao banco de dados, erro:" & vbNewLine & ex.ToString & "!"
         Finally
-            Con.Dispose()
+            con.Dispose()
             Cmd.Dispose()
         End Try
 
@@ -955,17 +955,17 @@ update tblCortesia set  NomeCliente = '' where NomeCliente is null
         strCmd2 = strCmd
         Dim strCmdSalvar2 As String = strCmd2
 
-        Con = New SqlConnection(strCon2)
-        Cmd = New SqlCommand(strCmdSalvar2, Con)
+        con = New SqlConnection(strCon2)
+        Cmd = New SqlCommand(strCmdSalvar2, con)
         Try
-            Con.Open()
+            con.Open()
             Cmd.ExecuteNonQuery()
             Return True
         Catch ex As Exception
             Dim Mensgaem As String = "Não foi possivel conectar ao banco de dados, erro:" & vbNewLine & ex.ToString & "!"
             txtBancoDados.Text += Mensgaem & vbNewLine
         Finally
-            Con.Dispose()
+            con.Dispose()
             Cmd.Dispose()
         End Try
 
@@ -1022,16 +1022,16 @@ update tblCortesia set  NomeCliente = '' where NomeCliente is null
         strCmd2 = strCmd
         Dim strCmdSalvar2 As String = strCmd2
 
-        Con = New SqlConnection(strCon2)
-        Cmd = New SqlCommand(strCmdSalvar2, Con)
+        con = New SqlConnection(strCon2)
+        Cmd = New SqlCommand(strCmdSalvar2, con)
         Try
-            Con.Open()
+            con.Open()
             Cmd.ExecuteNonQuery()
             Return True
         Catch ex As Exception
             Dim Mensgaem As String = "Não foi possivel conectar ao banco de dados, erro: " & strCmdSalvar2 & " " & vbNewLine & ex.ToString & "!"
         Finally
-            Con.Dispose()
+            con.Dispose()
             Cmd.Dispose()
         End Try
 
@@ -1048,16 +1048,16 @@ update tblCortesia set  NomeCliente = '' where NomeCliente is null
         strCmd2 = strCmd
         Dim strCmdSalvar2 As String = strCmd2
 
-        Con = New SqlConnection(strCon2)
-        Cmd = New SqlCommand(strCmdSalvar2, Con)
+        con = New SqlConnection(strCon2)
+        Cmd = New SqlCommand(strCmdSalvar2, con)
         Try
-            Con.Open()
+            con.Open()
             Cmd.ExecuteNonQuery()
             Return True
         Catch ex As Exception
             Dim Mensgaem As String = "Não foi possivel conectar ao banco de dados, erro:" & strCmd & vbNewLine & ex.ToString & "!"
         Finally
-            Con.Dispose()
+            con.Dispose()
             Cmd.Dispose()
         End Try
 
@@ -1197,14 +1197,14 @@ DESEJA CONTINUAR A ATUALIZAÇÃO MESMO ASSIM?", vbYesNo, "ALERTA DE BACKUP")
                 strCmd = "SELECT COUNT(*) as encontrado
                 FROM SYSOBJECTS
                 WHERE NAME = @nome"
-                Con = New SqlConnection(comando_Str_banco_dados)
-                Cmd = New SqlCommand(strCmd, Con)
+                con = New SqlConnection(comando_Str_banco_dados)
+                Cmd = New SqlCommand(strCmd, con)
                 Cmd.Parameters.AddWithValue("@nome", Linha_Procurando_script)
                 Try
                     Dim achado As String
                     Dim achoucoluna As String
 
-                    Con.Open()
+                    con.Open()
                     dr = Cmd.ExecuteReader
 
                     If dr.Read Then
@@ -1244,7 +1244,7 @@ DESEJA CONTINUAR A ATUALIZAÇÃO MESMO ASSIM?", vbYesNo, "ALERTA DE BACKUP")
                     Dim Mensgaem As String = "Falha ao consultar no banco de dados na tabela " & Linha_Procurando_script & "!"
                     txtBancoDados.Text += Mensgaem & vbNewLine
                 Finally
-                    Con.Dispose()
+                    con.Dispose()
                 End Try
                 ' The item text is the 1-based count, while the next line indexes with the 0-based
                 ' total_tabela_ler, so both must grow together.
@@ -1289,10 +1289,10 @@ DESEJA CONTINUAR A ATUALIZAÇÃO MESMO ASSIM?", vbYesNo, "ALERTA DE BACKUP")
             strCon = "server = " & txtServidor.Text & ";database = " & txtNomeBancoDados.Text & "; uid = " & txtUsuarioBanco.Text & "; pwd = " & txtSenhaBanco.Text & ""
             Dim strCmd As String
             strCmd = script
-            Con = New SqlConnection(strCon)
-            Cmd = New SqlCommand(strCmd, Con)
+            con = New SqlConnection(strCon)
+            Cmd = New SqlCommand(strCmd, con)
             Try
-                Con.Open()
+                con.Open()
                 Cmd.ExecuteNonQuery()
                 Return True
             Catch ex As Exception
@@ -1300,7 +1300,7 @@ DESEJA CONTINUAR A ATUALIZAÇÃO MESMO ASSIM?", vbYesNo, "ALERTA DE BACKUP")
                 txtBancoDados.Text += Mensgaem & vbNewLine
                 Return False
             Finally
-                Con.Dispose()
+                con.Dispose()
                 Cmd.Dispose()
             End Try
         End If
@@ -1319,15 +1319,15 @@ DESEJA CONTINUAR A ATUALIZAÇÃO MESMO ASSIM?", vbYesNo, "ALERTA DE BACKUP")
         ' BACKUP DATABASE accepts variables for both the database name and the disk path, so
         ' neither value is spliced into the SQL text.
         Dim strCmdSalvar As String = "backup database @nomeBanco TO DISK = @caminhoBackup"
-        Con = New SqlConnection(strCon)
-        Cmd = New SqlCommand(strCmdSalvar, Con)
+        con = New SqlConnection(strCon)
+        Cmd = New SqlCommand(strCmdSalvar, con)
         Cmd.Parameters.AddWithValue("@nomeBanco", txtNomeBancoDados.Text)
         Cmd.Parameters.AddWithValue("@caminhoBackup", caminhoBackup)
 
         ' 9000 seconds is two and a half hours, against the 30 second default of SqlCommand.
         Cmd.CommandTimeout = 9000
         Try
-            Con.Open()
+            con.Open()
             Cmd.ExecuteNonQuery()
 
 
@@ -1336,7 +1336,7 @@ DESEJA CONTINUAR A ATUALIZAÇÃO MESMO ASSIM?", vbYesNo, "ALERTA DE BACKUP")
             MsgBox("Não foi possivel conectar ao banco de dados para Realizar o backup na pasta C:\Taltedex_\Atualizacao\Backup. Comando: " & strCmdSalvar & ", erro 01:" & vbNewLine & ex.ToString, MsgBoxStyle.Information, "Erro ao Conectar")
             Return False
         Finally
-            Con.Dispose()
+            con.Dispose()
             Cmd.Dispose()
         End Try
 

@@ -10,9 +10,9 @@ Module GrupoProduto
     Dim connectionstring As String
     ''' <summary>
     ''' This string is built once, when the module is first used. The functions build their own
-    ''' copies, so they pick up the current banco_dados values.
+    ''' copies, so they pick up the current Banco_Dados values.
     ''' </summary>
-    Dim strCon As String = "server = " & banco_dados.server & ";" & "database = " & banco_dados.database & "; " & "uid = " & banco_dados.uid & "; " & "pwd = " & banco_dados.pwd & ""
+    Dim strCon As String = "server = " & Banco_Dados.server & ";" & "database = " & Banco_Dados.database & "; " & "uid = " & Banco_Dados.uid & "; " & "pwd = " & Banco_Dados.pwd & ""
     Dim Cmd As SqlCommand = Nothing
     Dim reader As SqlDataReader = Nothing
     Dim conn As SqlConnection = Nothing
@@ -118,7 +118,7 @@ set @Retorno = ''
 select @quantidade as quantidade, @Retorno as Retorno"
 
 
-        Dim strCon As String = "server = " & banco_dados.server & ";" & "database = " & banco_dados.database & "; " & "uid = " & banco_dados.uid & "; " & "pwd = " & banco_dados.pwd & ""
+        Dim strCon As String = "server = " & Banco_Dados.server & ";" & "database = " & Banco_Dados.database & "; " & "uid = " & Banco_Dados.uid & "; " & "pwd = " & Banco_Dados.pwd & ""
         con = New SqlConnection(strCon)
         Cmd = New SqlCommand(strSQL, con)
         Try
@@ -191,7 +191,7 @@ select @quantidade as quantidade, @Retorno as Retorno"
 
     Private Function CriarTabelaTemporaria()
         strCmdSalvar = criarTblTemporaria
-        Dim strCon As String = "server = " & banco_dados.server & ";" & "database = " & banco_dados.database & "; " & "uid = " & banco_dados.uid & "; " & "pwd = " & banco_dados.pwd & ""
+        Dim strCon As String = "server = " & Banco_Dados.server & ";" & "database = " & Banco_Dados.database & "; " & "uid = " & Banco_Dados.uid & "; " & "pwd = " & Banco_Dados.pwd & ""
         con = New SqlConnection(strCon)
         Cmd = New SqlCommand(strCmdSalvar, con)
 
@@ -210,7 +210,7 @@ select @quantidade as quantidade, @Retorno as Retorno"
     End Function
     Private Function salvarDadosTalelaTemporaria()
         strCmdSalvar = salvarDadosTblTemporario
-        Dim strCon As String = "server = " & banco_dados.server & ";" & "database = " & banco_dados.database & "; " & "uid = " & banco_dados.uid & "; " & "pwd = " & banco_dados.pwd & ""
+        Dim strCon As String = "server = " & Banco_Dados.server & ";" & "database = " & Banco_Dados.database & "; " & "uid = " & Banco_Dados.uid & "; " & "pwd = " & Banco_Dados.pwd & ""
         con = New SqlConnection(strCon)
         Cmd = New SqlCommand(strCmdSalvar, con)
 
@@ -230,7 +230,7 @@ select @quantidade as quantidade, @Retorno as Retorno"
 
     Private Function excluirTabelaAntiga()
         strCmdSalvar = "DROP TABLE " & tabelaAtual & ""
-        Dim strCon As String = "server = " & banco_dados.server & ";" & "database = " & banco_dados.database & "; " & "uid = " & banco_dados.uid & "; " & "pwd = " & banco_dados.pwd & ""
+        Dim strCon As String = "server = " & Banco_Dados.server & ";" & "database = " & Banco_Dados.database & "; " & "uid = " & Banco_Dados.uid & "; " & "pwd = " & Banco_Dados.pwd & ""
         con = New SqlConnection(strCon)
         Cmd = New SqlCommand(strCmdSalvar, con)
 
@@ -256,7 +256,7 @@ select @quantidade as quantidade, @Retorno as Retorno"
         If conn.State = ConnectionState.Open Then
             conn.Close()
         End If
-        connectionstring = "server = " & banco_dados.server & ";" & "database = " & banco_dados.database & "; " & "uid = " & banco_dados.uid & "; " & "pwd = " & banco_dados.pwd & ""
+        connectionstring = "server = " & Banco_Dados.server & ";" & "database = " & Banco_Dados.database & "; " & "uid = " & Banco_Dados.uid & "; " & "pwd = " & Banco_Dados.pwd & ""
         conn.ConnectionString = connectionstring
         ' An error opening the connection is shown like one of the CREATE, and returns False.
 
@@ -278,7 +278,7 @@ select @quantidade as quantidade, @Retorno as Retorno"
     End Function
     Private Function salvarDadosNovaTabela()
         strCmdSalvar = salvarDadosNovaTbl
-        Dim strCon As String = "server = " & banco_dados.server & ";" & "database = " & banco_dados.database & "; " & "uid = " & banco_dados.uid & "; " & "pwd = " & banco_dados.pwd & ""
+        Dim strCon As String = "server = " & Banco_Dados.server & ";" & "database = " & Banco_Dados.database & "; " & "uid = " & Banco_Dados.uid & "; " & "pwd = " & Banco_Dados.pwd & ""
         con = New SqlConnection(strCon)
         Cmd = New SqlCommand(strCmdSalvar, con)
         Try
@@ -298,7 +298,7 @@ select @quantidade as quantidade, @Retorno as Retorno"
         ' This name must match the table created in criarTblTemporaria and read in
         ' salvarDadosNovaTbl.
         strCmdSalvar = "DROP TABLE " & tabelaAtual & "_Temporaria"
-        Dim strCon As String = "server = " & banco_dados.server & ";" & "database = " & banco_dados.database & "; " & "uid = " & banco_dados.uid & "; " & "pwd = " & banco_dados.pwd & ""
+        Dim strCon As String = "server = " & Banco_Dados.server & ";" & "database = " & Banco_Dados.database & "; " & "uid = " & Banco_Dados.uid & "; " & "pwd = " & Banco_Dados.pwd & ""
         con = New SqlConnection(strCon)
         Cmd = New SqlCommand(strCmdSalvar, con)
 
@@ -317,7 +317,7 @@ select @quantidade as quantidade, @Retorno as Retorno"
     End Function
     Private Function EliminarEspacoNull()
         strCmdSalvar = excluirEspacoNull
-        Dim strCon As String = "server = " & banco_dados.server & ";" & "database = " & banco_dados.database & "; " & "uid = " & banco_dados.uid & "; " & "pwd = " & banco_dados.pwd & ""
+        Dim strCon As String = "server = " & Banco_Dados.server & ";" & "database = " & Banco_Dados.database & "; " & "uid = " & Banco_Dados.uid & "; " & "pwd = " & Banco_Dados.pwd & ""
         con = New SqlConnection(strCon)
         Cmd = New SqlCommand(strCmdSalvar, con)
 
