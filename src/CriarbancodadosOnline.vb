@@ -16,10 +16,10 @@ Module CriarbancodadosOnline
             Dim Qtipo As String = ""
             Dim Qtamanho As String = ""
             Dim Qcolumt As String = ""
-            Dim ConnStr As New SqlConnection("server = " & My.MySettingsProperty.Settings.Local_Servidor & ";database = " & My.MySettingsProperty.Settings.Nome_Banco & ";
-   uid = " & My.MySettingsProperty.Settings.Usuario_Banco & "; pwd = " & My.MySettingsProperty.Settings.Senha_Banco & "")
-            Dim conn1 As New SqlConnection("server = " & My.MySettingsProperty.Settings.Local_Servidor & ";database = " & My.MySettingsProperty.Settings.Nome_Banco & ";
-   uid = " & My.MySettingsProperty.Settings.Usuario_Banco & "; pwd = " & My.MySettingsProperty.Settings.Senha_Banco & "")
+            Dim ConnStr As New SqlConnection("server = " & My.Settings.Local_Servidor & ";database = " & My.Settings.Nome_Banco & ";
+   uid = " & My.Settings.Usuario_Banco & "; pwd = " & My.Settings.Senha_Banco & "")
+            Dim conn1 As New SqlConnection("server = " & My.Settings.Local_Servidor & ";database = " & My.Settings.Nome_Banco & ";
+   uid = " & My.Settings.Usuario_Banco & "; pwd = " & My.Settings.Senha_Banco & "")
             ' XTYPE 'U' limits the list to user tables, leaving out views, procedures and system
             ' objects.
             Dim cmd1 As New SqlCommand("SELECT name FROM SYSOBJECTS WHERE XTYPE='U'")
@@ -133,7 +133,7 @@ Module CriarbancodadosOnline
     Private Function ConsultarTabela(NomeTabela, ScriptTabela)
 
         Try
-            Dim ConnectionString As String = "Server= " & My.MySettingsProperty.Settings.Endereco_Servidor_Online & "; User= " & My.MySettingsProperty.Settings.Usuario_Banco_Online & "; Password=" & My.MySettingsProperty.Settings.Senha_Banco_Online & "; database=" & My.MySettingsProperty.Settings.Banco_Dados_Online & ""
+            Dim ConnectionString As String = "Server= " & My.Settings.Endereco_Servidor_Online & "; User= " & My.Settings.Usuario_Banco_Online & "; Password=" & My.Settings.Senha_Banco_Online & "; database=" & My.Settings.Banco_Dados_Online & ""
             Dim UsuarioMaquina As String = Environment.MachineName
 
             Dim Script_Selecionar As String = ScriptTabela
@@ -171,10 +171,10 @@ Module CriarbancodadosOnline
     Public Async Function Salvar_Estruturas_Tabelas() As Task(Of Integer)
         Try
             Dim ScriptTabela_saida As String = ""
-            Dim ConnStr As New SqlConnection("server = " & My.MySettingsProperty.Settings.Local_Servidor & ";database = " & My.MySettingsProperty.Settings.Nome_Banco & ";
-   uid = " & My.MySettingsProperty.Settings.Usuario_Banco & "; pwd = " & My.MySettingsProperty.Settings.Senha_Banco & "")
-            Dim conn1 As New SqlConnection("server = " & My.MySettingsProperty.Settings.Local_Servidor & ";database = " & My.MySettingsProperty.Settings.Nome_Banco & ";
-   uid = " & My.MySettingsProperty.Settings.Usuario_Banco & "; pwd = " & My.MySettingsProperty.Settings.Senha_Banco & "")
+            Dim ConnStr As New SqlConnection("server = " & My.Settings.Local_Servidor & ";database = " & My.Settings.Nome_Banco & ";
+   uid = " & My.Settings.Usuario_Banco & "; pwd = " & My.Settings.Senha_Banco & "")
+            Dim conn1 As New SqlConnection("server = " & My.Settings.Local_Servidor & ";database = " & My.Settings.Nome_Banco & ";
+   uid = " & My.Settings.Usuario_Banco & "; pwd = " & My.Settings.Senha_Banco & "")
 
             Dim cmd1 As New SqlCommand("SELECT name FROM SYSOBJECTS WHERE XTYPE='U' 
 order by name ")
@@ -306,7 +306,7 @@ id int NOT NULL auto_increment,"
             Dim nomeTABELA As String = script
 
             Dim scriptSalvar As String = script.replace(" ", "%20")
-            Dim url_buscar_criar As String = My.MySettingsProperty.Settings.LinkSitePrincipal & "central/criarnovatabela.php?script=" & nomeTABELA & ""
+            Dim url_buscar_criar As String = My.Settings.LinkSitePrincipal & "central/criarnovatabela.php?script=" & nomeTABELA & ""
 
             Dim endereco As String = url_buscar_criar
             Dim MetodoVerificar As String = ""
