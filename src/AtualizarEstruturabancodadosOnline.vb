@@ -113,9 +113,8 @@ order by name")
                         End If
                     End If
                 Next
-                Dim Lista_SQL As String = Script
                 ' Called for every table, even when Script is still empty.
-                AdicionarNovasColunasbancoOnline(NomeDaTabela, Lista_SQL)
+                AdicionarNovasColunasbancoOnline(NomeDaTabela, Script)
                 Dados_Tabela.Clear()
             Next
         Catch ex As Exception
@@ -220,7 +219,6 @@ order by name")
             Dim cadalinha() As String = Scripts_Tabela.Split(vbLf)
             Dim contagem As Integer = 0
             For Each linha In cadalinha
-                Dim Script_Linha As String = linha
                 Dim conexao As MySqlConnection
                 Dim cmd As MySqlCommand
                 Dim dr As MySqlDataReader
@@ -228,9 +226,8 @@ order by name")
                 Dim StrCon As String = "Server= " & My.Settings.Endereco_Servidor_Online & "; User= " & My.Settings.Usuario_Banco_Online & ";
     Password=" & My.Settings.Senha_Banco_Online & "; database=" & My.Settings.Banco_Dados_Online & ""
                 NomeComputador = Environment.MachineName
-                Dim strCmd As String = Script_Linha
                 conexao = New MySqlConnection(StrCon)
-                cmd = New MySqlCommand(strCmd, conexao)
+                cmd = New MySqlCommand(linha, conexao)
                 Try
                     If conexao.State = ConnectionState.Open Then conexao.Dispose()
                     conexao.Open()

@@ -302,19 +302,14 @@ id int NOT NULL auto_increment,"
                 arquivo_de_texto.WriteLine(script)
                 arquivo_de_texto.Close()
             End If
-            Dim conteudoscript As String = tabela
-            Dim nomeTABELA As String = script
-
             Dim scriptSalvar As String = script.replace(" ", "%20")
-            Dim url_buscar_criar As String = My.Settings.LinkSitePrincipal & "central/criarnovatabela.php?script=" & nomeTABELA & ""
-
-            Dim endereco As String = url_buscar_criar
+            Dim url_buscar_criar As String = My.Settings.LinkSitePrincipal & "central/criarnovatabela.php?script=" & script & ""
             Dim MetodoVerificar As String = ""
             Dim MetodoVerificar_Retorno As String = ""
 
             Try
                 Using client As New HttpClient()
-                    Using response As HttpResponseMessage = Await client.GetAsync(endereco)
+                    Using response As HttpResponseMessage = Await client.GetAsync(url_buscar_criar)
                         ' The body is read only on a success status. On any other status, only the
                         ' status code is logged.
                         If response.IsSuccessStatusCode = True Then

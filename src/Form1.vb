@@ -183,9 +183,8 @@ Public Class Form1
         If script = "" = False Then
 
             Dim string_conexao As String = "server = " & txtServidor.Text & ";database = " & txtNomeBancoDados.Text & "; uid = " & txtUsuarioBanco.Text & "; pwd = " & txtSenhaBanco.Text & ""
-            Dim comandoBanco As String = script
             con = New SqlConnection(string_conexao)
-            Cmd = New SqlCommand(comandoBanco, con)
+            Cmd = New SqlCommand(script, con)
 
 
             Try
@@ -625,9 +624,7 @@ order by name"
                         sys.tables.name, sys.columns.name"
 
                 Dim con As New SqlConnection(string_conexao)
-                Dim condigo As String
-                condigo = Linha
-                Dim cmd As New SqlCommand(condigo)
+                Dim cmd As New SqlCommand(Linha)
                 cmd.Parameters.AddWithValue("@tabela", StrColuna)
                 cmd.Parameters.AddWithValue("@coluna", pegar_nome_campo)
                 cmd.Connection = con
@@ -799,9 +796,7 @@ order by name"
                         sys.tables.name, sys.columns.name"
 
                 Dim con As New SqlConnection(string_conexao)
-                Dim condigo As String
-                condigo = Linha
-                Dim cmd As New SqlCommand(condigo)
+                Dim cmd As New SqlCommand(Linha)
                 cmd.Parameters.AddWithValue("@tabela", StrColuna)
                 cmd.Parameters.AddWithValue("@coluna", pegar_nome_campo)
                 cmd.Connection = con
@@ -952,9 +947,8 @@ order by name"
         ' are not copied, because NULL = NULL is not true in SQL.
         Dim comando As String = "update " & Identificador(tabela) & " set " & Identificador(coluna) & " = " & Identificador("provisorio_" & coluna) & " 
         where " & Identificador(primeiraColuna) & "=" & Identificador(primeiraColuna) & ""
-        Dim comandoBanco As String = comando
         con = New SqlConnection(string_conexao)
-        Cmd = New SqlCommand(comandoBanco, con)
+        Cmd = New SqlCommand(comando, con)
 
 
         Try
@@ -975,9 +969,8 @@ order by name"
     Private Function excluir_coluna_Provisoria(tabela, coluna, tipo_dado, quantidade)
         Dim string_conexao As String = "server = " & txtServidor.Text & ";database = " & txtNomeBancoDados.Text & "; uid = " & txtUsuarioBanco.Text & "; pwd = " & txtSenhaBanco.Text & ""
         Dim comando As String = "ALTER TABLE " & Identificador(tabela) & " DROP COLUMN  " & Identificador("provisorio_" & coluna) & ""
-        Dim comandoBanco As String = comando
         con = New SqlConnection(string_conexao)
-        Cmd = New SqlCommand(comandoBanco, con)
+        Cmd = New SqlCommand(comando, con)
 
 
         Try
@@ -999,9 +992,8 @@ order by name"
     Private Function excluir_coluna(tabela, coluna, tipo_dado, quantidade)
         Dim string_conexao As String = "server = " & txtServidor.Text & ";database = " & txtNomeBancoDados.Text & "; uid = " & txtUsuarioBanco.Text & "; pwd = " & txtSenhaBanco.Text & ""
         Dim comando As String = "ALTER TABLE " & Identificador(tabela) & " DROP COLUMN  " & Identificador(coluna) & ""
-        Dim comandoBanco As String = comando
         con = New SqlConnection(string_conexao)
-        Cmd = New SqlCommand(comandoBanco, con)
+        Cmd = New SqlCommand(comando, con)
 
 
         Try
@@ -1025,9 +1017,8 @@ order by name"
         ' Same WHERE as copiar_coluna: rows with a NULL first column are skipped.
         Dim comando As String = "update " & Identificador(tabela) & " set " & Identificador("provisorio_" & coluna) & " = " & Identificador(coluna) & " 
         where " & Identificador(primeiraColuna) & "=" & Identificador(primeiraColuna) & ""
-        Dim comandoBanco As String = comando
         con = New SqlConnection(string_conexao)
-        Cmd = New SqlCommand(comandoBanco, con)
+        Cmd = New SqlCommand(comando, con)
 
 
         Try
@@ -1100,9 +1091,8 @@ order by name"
         ' The provisional column is named provisorio_ plus the column name. A table already using
         ' such a name for its own data would have it dropped by the rebuild.
         Dim comando As String = "ALTER TABLE " & Identificador(tabela) & " ADD " & Identificador("provisorio_" & coluna) & " " & Novo_tipo & ""
-        Dim comandoBanco As String = comando
         con = New SqlConnection(string_conexao)
-        Cmd = New SqlCommand(comandoBanco, con)
+        Cmd = New SqlCommand(comando, con)
 
 
         Try
@@ -1174,9 +1164,8 @@ order by name"
 
         Dim string_conexao As String = "server = " & txtServidor.Text & ";database = " & txtNomeBancoDados.Text & "; uid = " & txtUsuarioBanco.Text & "; pwd = " & txtSenhaBanco.Text & ""
         Dim comando As String = "ALTER TABLE " & Identificador(tabela) & " ADD " & Identificador(coluna) & " " & Novo_tipo & ""
-        Dim comandoBanco As String = comando
         con = New SqlConnection(string_conexao)
-        Cmd = New SqlCommand(comandoBanco, con)
+        Cmd = New SqlCommand(comando, con)
 
 
         Try
@@ -1244,9 +1233,8 @@ order by name"
         ' The default goes inside quotes and SQL Server converts it to the column type, e.g. '0'
         ' for int or '0.00' for decimal. Only rows where the column is NULL change.
         Dim comando As String = "update " & Identificador(tabela) & " set " & Identificador(coluna) & "='" & Novo_tipo_valor & "' where " & Identificador(coluna) & " is null"
-        Dim comandoBanco As String = comando
         con = New SqlConnection(string_conexao)
-        Cmd = New SqlCommand(comandoBanco, con)
+        Cmd = New SqlCommand(comando, con)
 
 
         Try
@@ -1294,9 +1282,8 @@ order by name"
         Linha_Comando = Linha_Comando & ""
         Linha_Comando = Linha_Comando & ""
         Linha_Comando = Linha_Comando & ""
-        Dim comandoBanco As String = Linha_Comando
         con = New SqlConnection(string_conexao)
-        Cmd = New SqlCommand(comandoBanco, con)
+        Cmd = New SqlCommand(Linha_Comando, con)
 
 
         Try
@@ -1469,9 +1456,8 @@ order by name"
                                 (@Descricao,@Definicao,@Obs)"
 
         Dim string_conexao As String = "server = " & txtServidor.Text & ";database = " & txtNomeBancoDados.Text & "; uid = " & txtUsuarioBanco.Text & "; pwd = " & txtSenhaBanco.Text & ""
-        Dim comandoBanco As String = comando
         con = New SqlConnection(string_conexao)
-        Cmd = New SqlCommand(comandoBanco, con)
+        Cmd = New SqlCommand(comando, con)
         Cmd.Parameters.AddWithValue("@Descricao", Descricao)
         Cmd.Parameters.AddWithValue("@Definicao", Definicao)
         Cmd.Parameters.AddWithValue("@Obs", Obs)
@@ -1558,9 +1544,8 @@ update tblCortesia set  NomeCliente = '' where NomeCliente is null
 
 "
         Dim string_conexao As String = "server = " & txtServidor.Text & ";database = " & txtNomeBancoDados.Text & "; uid = " & txtUsuarioBanco.Text & "; pwd = " & txtSenhaBanco.Text & ""
-        Dim comandoBanco As String = comando2
         con = New SqlConnection(string_conexao)
-        Cmd = New SqlCommand(comandoBanco, con)
+        Cmd = New SqlCommand(comando2, con)
 
 
         Try
@@ -1614,9 +1599,8 @@ insert into tblSoftwereHouse (RasaoSocial, NomeFantasia,
         'www.empresa.example')
 "
         Dim string_conexao As String = "server = " & txtServidor.Text & ";database = " & txtNomeBancoDados.Text & "; uid = " & txtUsuarioBanco.Text & "; pwd = " & txtSenhaBanco.Text & ""
-        Dim comandoBanco As String = comando
         con = New SqlConnection(string_conexao)
-        Cmd = New SqlCommand(comandoBanco, con)
+        Cmd = New SqlCommand(comando, con)
 
 
         Try
@@ -1640,9 +1624,8 @@ insert into tblSoftwereHouse (RasaoSocial, NomeFantasia,
         ' not changed, because <> with NULL is not true.
         Dim comando As String = "update tblCadastroCaixa set NomePc = NumeroPcTerminal where id=id and NomePc <> NumeroPcTerminal"
         Dim string_conexao As String = "server = " & txtServidor.Text & ";database = " & txtNomeBancoDados.Text & "; uid = " & txtUsuarioBanco.Text & "; pwd = " & txtSenhaBanco.Text & ""
-        Dim comandoBanco As String = comando
         con = New SqlConnection(string_conexao)
-        Cmd = New SqlCommand(comandoBanco, con)
+        Cmd = New SqlCommand(comando, con)
 
 
         Try
@@ -2088,9 +2071,8 @@ ALTER TABLE " & Identificador(tabela) & " ADD Codigo_Empresa_Titular nvarchar(ma
 "
 
         Dim string_conexao As String = "server = " & txtServidor.Text & ";database = " & txtNomeBancoDados.Text & "; uid = " & txtUsuarioBanco.Text & "; pwd = " & txtSenhaBanco.Text & ""
-        Dim comandoBanco As String = comando
         con = New SqlConnection(string_conexao)
-        Cmd = New SqlCommand(comandoBanco, con)
+        Cmd = New SqlCommand(comando, con)
         Cmd.Parameters.AddWithValue("@tabela", tabela)
 
 

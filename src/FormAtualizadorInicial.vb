@@ -134,12 +134,10 @@ Public Class FormAtualizadorInicial
         strCmd = strCmd & ""
         strCmd = strCmd & ""
 
-        Dim strCmdSalvar As String = strCmd
-
         ' Every method here reassigns the one shared connection con, so calls must stay
         ' sequential.
         con = New SqlConnection(strCon)
-        Cmd = New SqlCommand(strCmdSalvar, con)
+        Cmd = New SqlCommand(strCmd, con)
 
         Try
             con.Open()
@@ -335,12 +333,9 @@ Public Class FormAtualizadorInicial
                                 (@Descricao,@Definicao,@Obs)"
         Dim strCon2 As String
         strCon2 = "server = " & txtServidor.Text & ";database = " & txtNomeBancoDados.Text & "; uid = " & txtUsuarioBanco.Text & "; pwd = " & txtSenhaBanco.Text & ""
-        Dim strCmd2 As String = ""
-        strCmd2 = strCmd
-        Dim strCmdSalvar2 As String = strCmd2
 
         con = New SqlConnection(strCon2)
-        Cmd = New SqlCommand(strCmdSalvar2, con)
+        Cmd = New SqlCommand(strCmd, con)
         Cmd.Parameters.AddWithValue("@Descricao", Descricao)
         Cmd.Parameters.AddWithValue("@Definicao", Definicao)
         Cmd.Parameters.AddWithValue("@Obs", Obs)
@@ -380,8 +375,6 @@ ALTER TABLE tblConfiguracaoterminal ADD UsarTaxaServicoTerminal nvarchar(10)
 END
 
 "
-        Dim strCmdSalvar As String
-
 
         Dim strCon2 As String
         strCon2 = "server = " & txtServidor.Text & ";database = " & txtNomeBancoDados.Text & "; uid = " & txtUsuarioBanco.Text & "; pwd = " & txtSenhaBanco.Text & ""
@@ -416,10 +409,9 @@ update tblCortesia set  CodigoCliente = '' where CodigoCliente is null
 update tblCortesia set  NomeCliente = '' where NomeCliente is null
 
 "
-        strCmdSalvar = strCmd2
 
         con = New SqlConnection(strCon2)
-        Cmd = New SqlCommand(strCmdSalvar, con)
+        Cmd = New SqlCommand(strCmd2, con)
         Try
             con.Open()
             ' The column script first, in a batch of its own.
@@ -445,12 +437,9 @@ update tblCortesia set  NomeCliente = '' where NomeCliente is null
         strCmd = "update tblCadastroCaixa set NomePc = NumeroPcTerminal where id=id and NomePc <> NumeroPcTerminal"
         Dim strCon2 As String
         strCon2 = "server = " & txtServidor.Text & ";database = " & txtNomeBancoDados.Text & "; uid = " & txtUsuarioBanco.Text & "; pwd = " & txtSenhaBanco.Text & ""
-        Dim strCmd2 As String = ""
-        strCmd2 = strCmd
-        Dim strCmdSalvar2 As String = strCmd2
 
         con = New SqlConnection(strCon2)
-        Cmd = New SqlCommand(strCmdSalvar2, con)
+        Cmd = New SqlCommand(strCmd, con)
         Try
             con.Open()
             Cmd.ExecuteNonQuery()
@@ -478,12 +467,9 @@ update tblCortesia set  NomeCliente = '' where NomeCliente is null
         SiteEmpresa='www.software.example' where Cod='1'"
         Dim strCon2 As String
         strCon2 = "server = " & txtServidor.Text & ";database = " & txtNomeBancoDados.Text & "; uid = " & txtUsuarioBanco.Text & "; pwd = " & txtSenhaBanco.Text & ""
-        Dim strCmd2 As String = ""
-        strCmd2 = strCmd
-        Dim strCmdSalvar2 As String = strCmd2
 
         con = New SqlConnection(strCon2)
-        Cmd = New SqlCommand(strCmdSalvar2, con)
+        Cmd = New SqlCommand(strCmd, con)
         Try
             con.Open()
             Cmd.ExecuteNonQuery()
@@ -756,12 +742,9 @@ update tblCortesia set  NomeCliente = '' where NomeCliente is null
         where " & Delimitar(primeiraColuna) & "=" & Delimitar(primeiraColuna) & ""
         Dim strCon2 As String
         strCon2 = "server = " & txtServidor.Text & ";database = " & txtNomeBancoDados.Text & "; uid = " & txtUsuarioBanco.Text & "; pwd = " & txtSenhaBanco.Text & ""
-        Dim strCmd2 As String = ""
-        strCmd2 = strCmd
-        Dim strCmdSalvar2 As String = strCmd2
 
         con = New SqlConnection(strCon2)
-        Cmd = New SqlCommand(strCmdSalvar2, con)
+        Cmd = New SqlCommand(strCmd, con)
         Try
             con.Open()
             Cmd.ExecuteNonQuery()
@@ -782,12 +765,9 @@ update tblCortesia set  NomeCliente = '' where NomeCliente is null
         strCmd = "ALTER TABLE " & Delimitar(tabela) & " DROP COLUMN  " & Delimitar(coluna) & ""
         Dim strCon2 As String
         strCon2 = "server = " & txtServidor.Text & ";database = " & txtNomeBancoDados.Text & "; uid = " & txtUsuarioBanco.Text & "; pwd = " & txtSenhaBanco.Text & ""
-        Dim strCmd2 As String = ""
-        strCmd2 = strCmd
-        Dim strCmdSalvar2 As String = strCmd2
 
         con = New SqlConnection(strCon2)
-        Cmd = New SqlCommand(strCmdSalvar2, con)
+        Cmd = New SqlCommand(strCmd, con)
         Try
             con.Open()
             Cmd.ExecuteNonQuery()
@@ -811,12 +791,9 @@ update tblCortesia set  NomeCliente = '' where NomeCliente is null
         where " & Delimitar(primeiraColuna) & "=" & Delimitar(primeiraColuna) & ""
         Dim strCon2 As String
         strCon2 = "server = " & txtServidor.Text & ";database = " & txtNomeBancoDados.Text & "; uid = " & txtUsuarioBanco.Text & "; pwd = " & txtSenhaBanco.Text & ""
-        Dim strCmd2 As String = ""
-        strCmd2 = strCmd
-        Dim strCmdSalvar2 As String = strCmd2
 
         con = New SqlConnection(strCon2)
-        Cmd = New SqlCommand(strCmdSalvar2, con)
+        Cmd = New SqlCommand(strCmd, con)
         Try
             con.Open()
             Cmd.ExecuteNonQuery()
@@ -885,12 +862,9 @@ update tblCortesia set  NomeCliente = '' where NomeCliente is null
         strCmd = "ALTER TABLE " & Delimitar(tabela) & " ADD " & Delimitar("provisorio_" & coluna) & " " & dado & ""
         Dim strCon2 As String
         strCon2 = "server = " & txtServidor.Text & ";database = " & txtNomeBancoDados.Text & "; uid = " & txtUsuarioBanco.Text & "; pwd = " & txtSenhaBanco.Text & ""
-        Dim strCmd2 As String = ""
-        strCmd2 = strCmd
-        Dim strCmdSalvar2 As String = strCmd2
 
         con = New SqlConnection(strCon2)
-        Cmd = New SqlCommand(strCmdSalvar2, con)
+        Cmd = New SqlCommand(strCmd, con)
         Try
             con.Open()
             Cmd.ExecuteNonQuery()
@@ -951,12 +925,9 @@ update tblCortesia set  NomeCliente = '' where NomeCliente is null
         strCmd = "ALTER TABLE " & Delimitar(tabela) & " ADD " & Delimitar(coluna) & " " & dado & ""
         Dim strCon2 As String
         strCon2 = "server = " & txtServidor.Text & ";database = " & txtNomeBancoDados.Text & "; uid = " & txtUsuarioBanco.Text & "; pwd = " & txtSenhaBanco.Text & ""
-        Dim strCmd2 As String = ""
-        strCmd2 = strCmd
-        Dim strCmdSalvar2 As String = strCmd2
 
         con = New SqlConnection(strCon2)
-        Cmd = New SqlCommand(strCmdSalvar2, con)
+        Cmd = New SqlCommand(strCmd, con)
         Try
             con.Open()
             Cmd.ExecuteNonQuery()
@@ -1018,18 +989,15 @@ update tblCortesia set  NomeCliente = '' where NomeCliente is null
         strCmd = "update " & Delimitar(tabela) & " set " & Delimitar(coluna) & "='" & Dado_tratado & "' where " & Delimitar(coluna) & " is null"
         Dim strCon2 As String
         strCon2 = "server = " & txtServidor.Text & ";database = " & txtNomeBancoDados.Text & "; uid = " & txtUsuarioBanco.Text & "; pwd = " & txtSenhaBanco.Text & ""
-        Dim strCmd2 As String = ""
-        strCmd2 = strCmd
-        Dim strCmdSalvar2 As String = strCmd2
 
         con = New SqlConnection(strCon2)
-        Cmd = New SqlCommand(strCmdSalvar2, con)
+        Cmd = New SqlCommand(strCmd, con)
         Try
             con.Open()
             Cmd.ExecuteNonQuery()
             Return True
         Catch ex As Exception
-            Dim Mensgaem As String = "Não foi possivel conectar ao banco de dados, erro: " & strCmdSalvar2 & " " & vbNewLine & ex.ToString & "!"
+            Dim Mensgaem As String = "Não foi possivel conectar ao banco de dados, erro: " & strCmd & " " & vbNewLine & ex.ToString & "!"
         Finally
             con.Dispose()
             Cmd.Dispose()
@@ -1044,12 +1012,9 @@ update tblCortesia set  NomeCliente = '' where NomeCliente is null
         strCmd = "ALTER TABLE " & Delimitar(tabela) & " DROP COLUMN  " & Delimitar("provisorio_" & coluna) & ""
         Dim strCon2 As String
         strCon2 = "server = " & txtServidor.Text & ";database = " & txtNomeBancoDados.Text & "; uid = " & txtUsuarioBanco.Text & "; pwd = " & txtSenhaBanco.Text & ""
-        Dim strCmd2 As String = ""
-        strCmd2 = strCmd
-        Dim strCmdSalvar2 As String = strCmd2
 
         con = New SqlConnection(strCon2)
-        Cmd = New SqlCommand(strCmdSalvar2, con)
+        Cmd = New SqlCommand(strCmd, con)
         Try
             con.Open()
             Cmd.ExecuteNonQuery()
