@@ -285,7 +285,7 @@ id int NOT NULL auto_increment,"
         Loop While i <= 200000000
         ' Task.FromResult does not start new work. ConsultarTabela has already run synchronously
         ' by the time the await completes.
-        Dim newtask As Integer = CInt(Await Task.FromResult(ConsultarTabela(nometablela, EstruturaTabela)))
+        Await Task.FromResult(ConsultarTabela(nometablela, EstruturaTabela))
 
 
         ' The result is always 1, whatever ConsultarTabela returned.

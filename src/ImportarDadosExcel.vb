@@ -38,7 +38,7 @@ Module ImportarDadosExcel
             Dim NomeArquivoSalvar As String = ""
             For i = 0 To Arquivos.Length - 1
 
-                Arquivo = CType(Arquivos.GetValue(i), FileInfo)
+                Arquivo = Arquivos(i)
 
                 Dim ArquivoNome = Arquivo.Name
                 ' Characters 13 and 14 of the name are the state, and everything after them, minus
@@ -289,7 +289,7 @@ Module ImportarDadosExcel
     ''' </summary>
     Dim Tela As String = ""
     Private Function CarregarCsv(ByVal nomeArquivo As String) As String(,)
-        Dim result As String(,) = New String(0 - 1, 0 - 1) {}
+        Dim result As String(,) = New String(-1, -1) {}
 
 
         Try
