@@ -353,7 +353,7 @@ Public Class Form1
 
     End Sub
 
-    Public Function Salvat_txt_Analise_financeiro()
+    Public Function Salvar_txt_Tabelas_Banco_Dados()
         ' Overwrites the list of table names, one per line in name order.
         ' buscar_nomes_tablas_pasta reads this list.
         Dim con As New SqlConnection("server = " & Banco_Dados.server & ";database = " & Banco_Dados.database & "; uid = " & Banco_Dados.uid & "; pwd = " & Banco_Dados.pwd & "")
@@ -410,7 +410,7 @@ order by name"
         ConfiguracaoConexao()
         Aguarde_Em_Andamento.Iniciar_Espera()
         Situacao = "."
-        Salvat_txt_Analise_financeiro()
+        Salvar_txt_Tabelas_Banco_Dados()
         GerarScrpt_Tabelas.Salvar_Script_Estruturas_Tabelas()
         salvar_estruturas_Tabelas()
 
@@ -549,8 +549,8 @@ order by name"
         Dim indexCount As Short
         ' The upper bound is 1, giving two elements for the two list columns.
         Dim subItemArray(1) As String
+        Dim StrNumero As String
         Dim StrTabela As String
-        Dim StrColuna As String
         Dim indexCounter, totalCount As Integer
         Dim QtdRegistrosAlterados As Integer = 0
         Dim QtdRegistrosNovos As Integer = 0
@@ -561,23 +561,22 @@ order by name"
 
             indexCount = 0
             Do
-                ' Sub-item 0 is the running number and sub-item 1 the table name, so StrColuna
-                ' receives the table name.
+                ' Sub-item 0 is the running number and sub-item 1 the table name.
                 subItemArray(indexCount) = lstPasta.Items(indexCounter).SubItems(indexCount).Text
                 indexCount = indexCount + 1
             Loop While indexCount <= 1
 
-            StrTabela = subItemArray(0)
-            StrColuna = subItemArray(1)
+            StrNumero = subItemArray(0)
+            StrTabela = subItemArray(1)
 
             Dim NomeDoArquivo As String = ""
-            Dim folderBD As String = "C:\Taltedex_\Atualizacao\Colunas_das_Tabelas\" & StrColuna & ""
+            Dim folderBD As String = "C:\Taltedex_\Atualizacao\Colunas_das_Tabelas\" & StrTabela & ""
             Dim direitorio As New DirectoryInfo(folderBD)
             Dim arquivos As FileInfo
             For Each arquivos In direitorio.GetFiles("*.txt")
                 NomeDoArquivo = arquivos.Name
 
-                Dim Coneteudo_Da_Tabela_a_Criar As String = "C:\Taltedex_\Atualizacao\Colunas_das_Tabelas\" & StrColuna & "\" & NomeDoArquivo & ""
+                Dim Coneteudo_Da_Tabela_a_Criar As String = "C:\Taltedex_\Atualizacao\Colunas_das_Tabelas\" & StrTabela & "\" & NomeDoArquivo & ""
                 Dim Coneteudo As String = ""
                 Dim LinhaNo As Integer = 0
                 Dim pegar_nome_campo As String = ""
@@ -625,7 +624,7 @@ order by name"
 
                 Dim con As New SqlConnection(string_conexao)
                 Dim cmd As New SqlCommand(Linha)
-                cmd.Parameters.AddWithValue("@tabela", StrColuna)
+                cmd.Parameters.AddWithValue("@tabela", StrTabela)
                 cmd.Parameters.AddWithValue("@coluna", pegar_nome_campo)
                 cmd.Connection = con
                 Dim tb As New DataSet()
@@ -658,7 +657,7 @@ order by name"
                     If Coneteudo = resultado_do_banco Then
 
                     Else
-                        Dim Mensagem As String = "Tabela Banco: " & StrColuna & " e Coluna  " & vbCrLf & resultado_do_banco & vbCrLf & " tabela atualização: " & vbCrLf & Coneteudo & vbCrLf & " = diferente do banco"
+                        Dim Mensagem As String = "Tabela Banco: " & StrTabela & " e Coluna  " & vbCrLf & resultado_do_banco & vbCrLf & " tabela atualização: " & vbCrLf & Coneteudo & vbCrLf & " = diferente do banco"
 
 
                         MsgBox(Mensagem, )
@@ -669,10 +668,10 @@ order by name"
                 ' This runs once per column file, not once per table. For tblGrupoProduto,
                 ' GrupoProduto.tblGrupoProduto is therefore called once for every exported column
                 ' of that table.
-                If atualizar_banco(StrColuna) = True Then
+                If atualizar_banco(StrTabela) = True Then
 
 
-                    tratar_coluna_Null(StrColuna, pegar_nome_campo, pegar_tipo_campo, pegar_Tamanho_campo)
+                    tratar_coluna_Null(StrTabela, pegar_nome_campo, pegar_tipo_campo, pegar_Tamanho_campo)
                     QtdRegistrosNovos = QtdRegistrosNovos + 1
                 Else
 
@@ -721,8 +720,8 @@ order by name"
         verificar_colunas = "iniciado"
         Dim indexCount As Short
         Dim subItemArray(1) As String
+        Dim StrNumero As String
         Dim StrTabela As String
-        Dim StrColuna As String
         Dim indexCounter, totalCount As Integer
         Dim QtdRegistrosAlterados As Integer = 0
         Dim QtdRegistrosNovos As Integer = 0
@@ -733,23 +732,22 @@ order by name"
 
             indexCount = 0
             Do
-                ' Sub-item 0 is the running number and sub-item 1 the table name, which StrColuna
-                ' receives.
+                ' Sub-item 0 is the running number and sub-item 1 the table name.
                 subItemArray(indexCount) = lstPasta.Items(indexCounter).SubItems(indexCount).Text
                 indexCount = indexCount + 1
             Loop While indexCount <= 1
 
-            StrTabela = subItemArray(0)
-            StrColuna = subItemArray(1)
+            StrNumero = subItemArray(0)
+            StrTabela = subItemArray(1)
 
             Dim NomeDoArquivo As String = ""
-            Dim folderBD As String = "C:\Taltedex_\Atualizacao\Colunas_das_Tabelas\" & StrColuna & ""
+            Dim folderBD As String = "C:\Taltedex_\Atualizacao\Colunas_das_Tabelas\" & StrTabela & ""
             Dim direitorio As New DirectoryInfo(folderBD)
             Dim arquivos As FileInfo
             For Each arquivos In direitorio.GetFiles("*.txt")
                 NomeDoArquivo = arquivos.Name
 
-                Dim Coneteudo_Da_Tabela_a_Criar As String = "C:\Taltedex_\Atualizacao\Colunas_das_Tabelas\" & StrColuna & "\" & NomeDoArquivo & ""
+                Dim Coneteudo_Da_Tabela_a_Criar As String = "C:\Taltedex_\Atualizacao\Colunas_das_Tabelas\" & StrTabela & "\" & NomeDoArquivo & ""
                 Dim Coneteudo As String = ""
                 Dim LinhaNo As Integer = 0
                 Dim pegar_nome_campo As String = ""
@@ -797,7 +795,7 @@ order by name"
 
                 Dim con As New SqlConnection(string_conexao)
                 Dim cmd As New SqlCommand(Linha)
-                cmd.Parameters.AddWithValue("@tabela", StrColuna)
+                cmd.Parameters.AddWithValue("@tabela", StrTabela)
                 cmd.Parameters.AddWithValue("@coluna", pegar_nome_campo)
                 cmd.Connection = con
                 Dim tb As New DataSet()
@@ -833,7 +831,7 @@ order by name"
                     If Coneteudo = resultado_do_banco Then
 
                     Else
-                        Dim Mensagem As String = "Tabela Banco: " & StrColuna & " e Coluna  " & vbCrLf & resultado_do_banco & vbCrLf & " tabela atualização: " & vbCrLf & Coneteudo & vbCrLf & " = diferente do banco"
+                        Dim Mensagem As String = "Tabela Banco: " & StrTabela & " e Coluna  " & vbCrLf & resultado_do_banco & vbCrLf & " tabela atualização: " & vbCrLf & Coneteudo & vbCrLf & " = diferente do banco"
                         ' Rebuild of a changed column, and the order matters. First a leftover
                         ' provisorio_ column is dropped. Then the provisional column is added with
                         ' the new type and the values are copied into it. The original is dropped
@@ -841,25 +839,25 @@ order by name"
                         ' the provisional column is dropped and NULLs get defaults. Dropping the
                         ' original before the first copy would lose its data, so when the
                         ' provisional column cannot be added or filled the rebuild stops there.
-                        excluir_coluna_Provisoria(StrColuna, pegar_nome_campo, pegar_tipo_campo, pegar_Tamanho_campo)
+                        excluir_coluna_Provisoria(StrTabela, pegar_nome_campo, pegar_tipo_campo, pegar_Tamanho_campo)
 
                         ' The first column's name is used only in the WHERE of the two copy
                         ' updates.
-                        Dim PrimeiraColunaTabela As String = Primeira_coluna(StrColuna)
+                        Dim PrimeiraColunaTabela As String = Primeira_coluna(StrTabela)
 
 
-                        If criar_coluna_provisoria(StrColuna, pegar_nome_campo, pegar_tipo_campo, pegar_Tamanho_campo) AndAlso
-                            copiar_coluna_provisoria(StrColuna, pegar_nome_campo, pegar_tipo_campo, pegar_Tamanho_campo, PrimeiraColunaTabela) Then
+                        If criar_coluna_provisoria(StrTabela, pegar_nome_campo, pegar_tipo_campo, pegar_Tamanho_campo) AndAlso
+                            copiar_coluna_provisoria(StrTabela, pegar_nome_campo, pegar_tipo_campo, pegar_Tamanho_campo, PrimeiraColunaTabela) Then
 
-                            excluir_coluna(StrColuna, pegar_nome_campo, pegar_tipo_campo, pegar_Tamanho_campo)
-                            criar_coluna(StrColuna, pegar_nome_campo, pegar_tipo_campo, pegar_Tamanho_campo)
+                            excluir_coluna(StrTabela, pegar_nome_campo, pegar_tipo_campo, pegar_Tamanho_campo)
+                            criar_coluna(StrTabela, pegar_nome_campo, pegar_tipo_campo, pegar_Tamanho_campo)
 
 
-                            copiar_coluna(StrColuna, pegar_nome_campo, pegar_tipo_campo, pegar_Tamanho_campo, PrimeiraColunaTabela)
+                            copiar_coluna(StrTabela, pegar_nome_campo, pegar_tipo_campo, pegar_Tamanho_campo, PrimeiraColunaTabela)
 
-                            excluir_coluna_Provisoria(StrColuna, pegar_nome_campo, pegar_tipo_campo, pegar_Tamanho_campo)
+                            excluir_coluna_Provisoria(StrTabela, pegar_nome_campo, pegar_tipo_campo, pegar_Tamanho_campo)
 
-                            tratar_coluna_Null(StrColuna, pegar_nome_campo, pegar_tipo_campo, pegar_Tamanho_campo)
+                            tratar_coluna_Null(StrTabela, pegar_nome_campo, pegar_tipo_campo, pegar_Tamanho_campo)
 
 
                             QtdRegistrosAlterados = QtdRegistrosAlterados + 1
@@ -870,11 +868,11 @@ order by name"
                 ' No row means the column is missing from the table, so it is added and then its
                 ' NULLs are filled.
                 If QtdRegistros_colunas = 0 Then
-                    If criar_coluna(StrColuna, pegar_nome_campo, pegar_tipo_campo, pegar_Tamanho_campo) = True Then
-                        tratar_coluna_Null(StrColuna, pegar_nome_campo, pegar_tipo_campo, pegar_Tamanho_campo)
+                    If criar_coluna(StrTabela, pegar_nome_campo, pegar_tipo_campo, pegar_Tamanho_campo) = True Then
+                        tratar_coluna_Null(StrTabela, pegar_nome_campo, pegar_tipo_campo, pegar_Tamanho_campo)
                         QtdRegistrosNovos = QtdRegistrosNovos + 1
                     Else
-                        MsgBox("Não existe" & " na tabela " & StrColuna & " a coluna " & pegar_nome_campo & " - dr.Read negativo")
+                        MsgBox("Não existe" & " na tabela " & StrTabela & " a coluna " & pegar_nome_campo & " - dr.Read negativo")
                     End If
 
                 End If
@@ -1962,7 +1960,7 @@ insert into tblSoftwereHouse (RasaoSocial, NomeFantasia,
         End Try
     End Sub
 
-    Private Sub Label8_Click(sender As Object, e As EventArgs) Handles lblSiteImpostoIBPT.Click
+    Private Sub lblSiteImpostoIBPT_Click(sender As Object, e As EventArgs) Handles lblSiteImpostoIBPT.Click
         Try
             ' The label text is started through the shell, which opens it in the default browser.
             Dim Pinfo As New ProcessStartInfo(lblSiteImpostoIBPT.Text)
