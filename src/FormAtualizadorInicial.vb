@@ -207,7 +207,7 @@ Public Class FormAtualizadorInicial
     ''' formConfiguracaoSistema; otherwise a message box reports that none were needed.
     ''' </summary>
     Private Function Atualizar_configuracoes()
-        Dim codigo As String = ""
+        Dim NomeArquivo As String = ""
         Dim StrArquivosPasta As String = "C:\Taltedex_\Atualizacao\Incluir_Configuracoes"
         Dim Retornado As String = ""
 
@@ -215,7 +215,7 @@ Public Class FormAtualizadorInicial
         Dim ArquivosPasta() As System.IO.FileInfo
         Dim ArquivoPasta As System.IO.FileInfo
         Dim i As Integer
-        Dim CriarTabela As Integer = 0
+        Dim QtdIncluidas As Integer = 0
         DiretorioInfo = New System.IO.DirectoryInfo(StrArquivosPasta)
         ' GetFiles throws when the folder is missing; nothing here catches it, so the rest of
         ' Button1_Click is skipped.
@@ -223,9 +223,9 @@ Public Class FormAtualizadorInicial
 
         For i = 0 To ArquivosPasta.Length - 1
             ArquivoPasta = ArquivosPasta.GetValue(i)
-            codigo = ArquivoPasta.Name
+            NomeArquivo = ArquivoPasta.Name
 
-            Dim arquivoTexto As String = StrArquivosPasta & "\" & codigo & ""
+            Dim arquivoTexto As String = StrArquivosPasta & "\" & NomeArquivo & ""
             Dim LinhaPorLinha As String = ""
             Dim totalLinhas As Integer = 0
             Dim PrimeiraLinha As String = ""
@@ -268,14 +268,14 @@ Public Class FormAtualizadorInicial
                 Dim conexao As New SqlConnection("server = " & Banco_Dados.server & ";database = " & Banco_Dados.database & "; uid = " & Banco_Dados.uid & "; pwd = " & Banco_Dados.pwd & "")
 
                 'ABRE BANCO E PEGAR COMANDO SQL SALVO
-                Dim strCmd As New SqlCommand("select Descricao, Definicao, Obs from tblConfiguracaoGeral where Descricao=@Descricao")
-                strCmd.Parameters.AddWithValue("@Descricao", PrimeiraLinha)
-                strCmd.Connection = conexao
+                Dim cmdConfiguracao As New SqlCommand("select Descricao, Definicao, Obs from tblConfiguracaoGeral where Descricao=@Descricao")
+                cmdConfiguracao.Parameters.AddWithValue("@Descricao", PrimeiraLinha)
+                cmdConfiguracao.Connection = conexao
                 Dim ds As New DataSet
                 Dim da As New SqlDataAdapter
                 Try
                     conexao.Open()
-                    da.SelectCommand = strCmd
+                    da.SelectCommand = cmdConfiguracao
                     da.Fill(ds, "tblConfiguracaoGeral")
                     conexao.Close()
                 Catch ex As Exception
@@ -302,7 +302,7 @@ Public Class FormAtualizadorInicial
                         ' Descriptions are joined by ','; A then B gives A','B.
                         Retornado = Retornado & "','" & PrimeiraLinha
                     End If
-                    CriarTabela += 1
+                    QtdIncluidas += 1
                 End If
 
             Else
@@ -310,7 +310,7 @@ Public Class FormAtualizadorInicial
             End If
         Next
         Dim texto_mensagem As String = "Configurações verificadas com sucesso!"
-        If CriarTabela > 0 Then
+        If QtdIncluidas > 0 Then
             formConfiguracaoSistema.listaConfiguracao(Retornado)
             formConfiguracaoSistema.Show()
             Return True
@@ -504,7 +504,7 @@ update tblCortesia set  NomeCliente = '' where NomeCliente is null
         Dim i As Short
 
         Dim PegarInfoLista(1) As String
-        Dim Nome As String
+        Dim Numero As String
         Dim texto_Buscar_Pasta As String
         Dim qtdRegistros As Integer
         ' Contador_Coluna counts rebuilt columns and Contador_quantidade_coluna counts newly
@@ -522,11 +522,11 @@ update tblCortesia set  NomeCliente = '' where NomeCliente is null
 
             Next
 
-            Nome = PegarInfoLista(0)
+            Numero = PegarInfoLista(0)
             texto_Buscar_Pasta = PegarInfoLista(1)
 
             'ABRE ARQUIVO E SALVAL INFORMAÇÕES EM STRINGS
-            Dim codigo As String = ""
+            Dim NomeArquivo As String = ""
             ' Each table has its own folder with one .txt per column: line one the column name,
             ' line two the sys.types name, line three the max_length. GetFiles throws if the
             ' folder is missing, and nothing in this function catches it, so the handler in
@@ -540,9 +540,9 @@ update tblCortesia set  NomeCliente = '' where NomeCliente is null
             Dim ContadorArquivo As Integer
             For ContadorArquivo = 0 To ArquivosPasta.Length - 1
                 ArquivoPasta = ArquivosPasta.GetValue(ContadorArquivo)
-                codigo = ArquivoPasta.Name
+                NomeArquivo = ArquivoPasta.Name
 
-                Dim arquivoTexto As String = StrArquivosPasta_sql & "\" & codigo & ""
+                Dim arquivoTexto As String = StrArquivosPasta_sql & "\" & NomeArquivo & ""
                 Dim LinhaPorLinha As String = ""
 
                 Dim totalLinhas As Integer = 0
@@ -584,7 +584,7 @@ update tblCortesia set  NomeCliente = '' where NomeCliente is null
                 Dim cnc As New SqlConnection("server = " & Banco_Dados.server & ";database = " & Banco_Dados.database & "; uid = " & Banco_Dados.uid & "; pwd = " & Banco_Dados.pwd & "")
 
                 'ABRE BANCO E PEGAR COMANDO SQL SALVO
-                Dim Strcmd_produto As New SqlCommand("SELECT  sys.columns.name AS COLUNA,
+                Dim cmd_colunas As New SqlCommand("SELECT  sys.columns.name AS COLUNA,
                         sys.types.name AS TIPO,
                         sys.columns.max_length AS TAMANHO
                         FROM    sys.columns 
@@ -593,15 +593,15 @@ update tblCortesia set  NomeCliente = '' where NomeCliente is null
                         WHERE   sys.tables.NAME = @tabela and sys.columns.name=@coluna
                         ORDER BY 
                         sys.tables.name, sys.columns.name")
-                Strcmd_produto.Parameters.AddWithValue("@tabela", texto_Buscar_Pasta)
-                Strcmd_produto.Parameters.AddWithValue("@coluna", PrimeiraLinha)
-                Strcmd_produto.Connection = cnc
-                Dim ds_produto As New DataSet
-                Dim da_produto As New SqlDataAdapter
+                cmd_colunas.Parameters.AddWithValue("@tabela", texto_Buscar_Pasta)
+                cmd_colunas.Parameters.AddWithValue("@coluna", PrimeiraLinha)
+                cmd_colunas.Connection = cnc
+                Dim ds_colunas As New DataSet
+                Dim da_colunas As New SqlDataAdapter
                 Try
                     cnc.Open()
-                    da_produto.SelectCommand = Strcmd_produto
-                    da_produto.Fill(ds_produto, "sys.columns")
+                    da_colunas.SelectCommand = cmd_colunas
+                    da_colunas.Fill(ds_colunas, "sys.columns")
                     cnc.Close()
                 Catch ex As Exception
                     Dim Mensgaem As String = "Erro ao buscar tabelas do banco!"
@@ -614,10 +614,10 @@ update tblCortesia set  NomeCliente = '' where NomeCliente is null
                 Dim banco_coluna_quantidade As Integer = 0
                 Dim banco_coluna_quantidade2 As Integer = 0
 
-                For Contador_tabela = 0 To ds_produto.Tables("sys.columns").Rows.Count - 1
-                    banco_coluna_nome = ds_produto.Tables("sys.columns").Rows(Contador_tabela)("COLUNA")
-                    banco_coluna_tipo = ds_produto.Tables("sys.columns").Rows(Contador_tabela)("TIPO")
-                    banco_coluna_tamanho = ds_produto.Tables("sys.columns").Rows(Contador_tabela)("TAMANHO")
+                For Contador_tabela = 0 To ds_colunas.Tables("sys.columns").Rows.Count - 1
+                    banco_coluna_nome = ds_colunas.Tables("sys.columns").Rows(Contador_tabela)("COLUNA")
+                    banco_coluna_tipo = ds_colunas.Tables("sys.columns").Rows(Contador_tabela)("TIPO")
+                    banco_coluna_tamanho = ds_colunas.Tables("sys.columns").Rows(Contador_tabela)("TAMANHO")
 
                     Dim info_banco As String = banco_coluna_nome & vbNewLine & banco_coluna_tipo & vbNewLine & banco_coluna_tamanho & vbNewLine
 
@@ -1099,14 +1099,14 @@ DESEJA CONTINUAR A ATUALIZAÇÃO MESMO ASSIM?", vbYesNo, "ALERTA DE BACKUP")
         lstBanco_Dados.Items.Clear()
         Dim connectionString As String = "server = " & Banco_Dados.server & ";database = " & Banco_Dados.database & "; uid = " & Banco_Dados.uid & "; pwd = " & Banco_Dados.pwd & ""
         Dim con = New SqlConnection(connectionString)
-        Dim cmdmusica As New SqlCommand("SELECT name FROM SYSOBJECTS WHERE XTYPE='U'")
-        cmdmusica.Connection = con
-        Dim dsmusica As New DataSet
-        Dim damusica As New SqlDataAdapter
+        Dim cmdTabelas As New SqlCommand("SELECT name FROM SYSOBJECTS WHERE XTYPE='U'")
+        cmdTabelas.Connection = con
+        Dim dsTabelas As New DataSet
+        Dim daTabelas As New SqlDataAdapter
         Try
             con.Open()
-            damusica.SelectCommand = cmdmusica
-            damusica.Fill(dsmusica, "SYSOBJECTS")
+            daTabelas.SelectCommand = cmdTabelas
+            daTabelas.Fill(dsTabelas, "SYSOBJECTS")
             con.Close()
         Catch ex As Exception
             Dim Mensgaem As String = "Erro ao buscar tabelas do banco " & txtNomeBancoDados.Text & "!"
@@ -1116,10 +1116,10 @@ DESEJA CONTINUAR A ATUALIZAÇÃO MESMO ASSIM?", vbYesNo, "ALERTA DE BACKUP")
         End Try
         Dim Contador_Resultado As Integer = 0
         Dim ContadorLinhasTotal As Integer = 0
-        For Contador = 0 To dsmusica.Tables("SYSOBJECTS").Rows.Count - 1
+        For Contador = 0 To dsTabelas.Tables("SYSOBJECTS").Rows.Count - 1
             ContadorLinhasTotal += 1
             lstBanco_Dados.Items.Add(ContadorLinhasTotal) ' codigo
-            lstBanco_Dados.Items(Contador_Resultado).SubItems.Add(dsmusica.Tables("SYSOBJECTS").Rows(Contador)("name"))
+            lstBanco_Dados.Items(Contador_Resultado).SubItems.Add(dsTabelas.Tables("SYSOBJECTS").Rows(Contador)("name"))
             Contador_Resultado += 1 ' representa a quantidade de registro
 
 
@@ -1135,14 +1135,14 @@ DESEJA CONTINUAR A ATUALIZAÇÃO MESMO ASSIM?", vbYesNo, "ALERTA DE BACKUP")
     ''' </summary>
     Private Function buscar_nomes_tablas_pasta()
         Dim contador_nao_existe = 0
-        Dim objReader_cliente As StreamReader 'FAZER UM ARQUIVO GERAL COM AS TABELAS DO BANCO
+        Dim objReader_tabelas As StreamReader 'FAZER UM ARQUIVO GERAL COM AS TABELAS DO BANCO
         Dim nomeTabela_Ler As String
         Dim Linha_Procurando_script As String
         lstPasta.Items.Clear()
         If File.Exists("C:\Taltedex_\Atualizacao\Tabelas_Banco_Dados.txt") Then
 
-            objReader_cliente = New StreamReader("C:\Taltedex_\Atualizacao\Tabelas_Banco_Dados.txt")
-            nomeTabela_Ler = objReader_cliente.ReadLine
+            objReader_tabelas = New StreamReader("C:\Taltedex_\Atualizacao\Tabelas_Banco_Dados.txt")
+            nomeTabela_Ler = objReader_tabelas.ReadLine
 
             Dim comando_Str_banco_dados As String
             comando_Str_banco_dados = "server = " & txtServidor.Text & ";database = " & txtNomeBancoDados.Text & "; uid = " & txtUsuarioBanco.Text & "; pwd = " & txtSenhaBanco.Text & ""
@@ -1167,7 +1167,7 @@ DESEJA CONTINUAR A ATUALIZAÇÃO MESMO ASSIM?", vbYesNo, "ALERTA DE BACKUP")
                 Cmd.Parameters.AddWithValue("@nome", Linha_Procurando_script)
                 Try
                     Dim achado As String
-                    Dim achoucoluna As String
+                    Dim arquivoScript As String
 
                     con.Open()
                     dr = Cmd.ExecuteReader
@@ -1181,11 +1181,11 @@ DESEJA CONTINUAR A ATUALIZAÇÃO MESMO ASSIM?", vbYesNo, "ALERTA DE BACKUP")
                             If achado = 0 Then
                                 'NAO ACHOU NO BANCO ENTAO CRIE E APARECE MENSAGEM DE NAO ACHADO
                                 txtPasta.Text += "Não existe no banco a tabela " & Linha_Procurando_script & vbNewLine
-                                achoucoluna = "C:\Taltedex_\Atualizacao\Tabelas_a_Criar\" & Linha_Procurando_script & ".txt"
+                                arquivoScript = "C:\Taltedex_\Atualizacao\Tabelas_a_Criar\" & Linha_Procurando_script & ".txt"
 
-                                If File.Exists(achoucoluna) Then
+                                If File.Exists(arquivoScript) Then
 
-                                    Dim objReader_ab As New StreamReader(achoucoluna)
+                                    Dim objReader_ab As New StreamReader(arquivoScript)
                                     Dim attexto_ab As String = objReader_ab.ReadToEnd()
                                     objReader_ab.Close()
                                     txtScript.Text = attexto_ab
@@ -1216,12 +1216,12 @@ DESEJA CONTINUAR A ATUALIZAÇÃO MESMO ASSIM?", vbYesNo, "ALERTA DE BACKUP")
                 lstPasta.Items.Add(total_tabela_ler2)
                 lstPasta.Items(total_tabela_ler).SubItems.Add(nomeTabela_Ler)
                 total_tabela_ler += 1
-                nomeTabela_Ler = objReader_cliente.ReadLine
+                nomeTabela_Ler = objReader_tabelas.ReadLine
 
 
             Loop
 
-            objReader_cliente.Close()
+            objReader_tabelas.Close()
         Else
             MessageBox.Show("Arquivo não existe")
         End If
