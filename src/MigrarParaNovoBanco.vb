@@ -144,7 +144,7 @@ SELECT COUNT(*) as QtdBanco FROM sys.databases WHERE name = 'COMERCIAL_TEMPORARI
         Dim i, w, qtditem As Integer
         Dim itensseparados() As String = {"", ""}
         Dim Vitens, COntemtabela, addicionarFK As String
-        Dim tabela, CampoID As String
+        Dim Numero, NomeTabela As String
         Dim Qtdinserir, QtdExcluir, QtdTabeladeletadas As Integer
 
 
@@ -163,8 +163,8 @@ SELECT COUNT(*) as QtdBanco FROM sys.databases WHERE name = 'COMERCIAL_TEMPORARI
                 For w = 0 To 1
                     itensseparados(w) = Form1.lstPasta.Items(i).SubItems(w).Text
                 Next
-                tabela = itensseparados(0)
-                CampoID = itensseparados(1)
+                Numero = itensseparados(0)
+                NomeTabela = itensseparados(1)
 
                 Dim ScriptNovoBanco, VariavelBanco As String
 
@@ -178,9 +178,9 @@ SELECT COUNT(*) as QtdBanco FROM sys.databases WHERE name = 'COMERCIAL_TEMPORARI
                 itensseparadosII = ""
                 FinalvalorII = ""
 
-                If (System.IO.File.Exists("C:\Taltedex_\Atualizacao\NovoBancoDados\NovasTabelasBigint\" & CampoID & ".txt") = True) Then
+                If (System.IO.File.Exists("C:\Taltedex_\Atualizacao\NovoBancoDados\NovasTabelasBigint\" & NomeTabela & ".txt") = True) Then
 
-                    Dim readerII As New System.IO.StreamReader("C:\Taltedex_\Atualizacao\NovoBancoDados\NovasTabelasBigint\" & CampoID & ".txt")
+                    Dim readerII As New System.IO.StreamReader("C:\Taltedex_\Atualizacao\NovoBancoDados\NovasTabelasBigint\" & NomeTabela & ".txt")
                     Dim line As String = readerII.ReadToEnd()
                     readerII.Close()
                     ' Every table created in the file gets the prefix. For example, "CREATE TABLE
@@ -191,7 +191,7 @@ SELECT COUNT(*) as QtdBanco FROM sys.databases WHERE name = 'COMERCIAL_TEMPORARI
                     ' Counts files found, not tables created.
                     QtdTabeladeletadas += 1
 
-                    If CampoID = "tblGrupoProduto" Then
+                    If NomeTabela = "tblGrupoProduto" Then
                         MsgBox("tblIBPT", Nothing, Nothing)
                     End If
 
@@ -204,13 +204,13 @@ SELECT COUNT(*) as QtdBanco FROM sys.databases WHERE name = 'COMERCIAL_TEMPORARI
 declare @TemATabela as int;
 declare @PrecisaCriar as int;
 
-set @TemATabela = (select COUNT(*) from " & My.Settings.Nome_Banco & ".information_schema.tables where TABLE_NAME = 'Temporario_" & CampoID & "')
+set @TemATabela = (select COUNT(*) from " & My.Settings.Nome_Banco & ".information_schema.tables where TABLE_NAME = 'Temporario_" & NomeTabela & "')
 set @PrecisaCriar = (SELECT COUNT(*) AS qtdInt
                      FROM INFORMATION_SCHEMA.COLUMNS
-                     WHERE TABLE_NAME = '" & CampoID & "' AND DATA_TYPE = 'int')
+                     WHERE TABLE_NAME = '" & NomeTabela & "' AND DATA_TYPE = 'int')
 
 if @TemATabela > 0
-DROP TABLE Temporario_" & CampoID & "
+DROP TABLE Temporario_" & NomeTabela & "
 
 
 if @PrecisaCriar > 0
@@ -257,7 +257,7 @@ if @PrecisaCriar > 0
         Dim i, w, qtditem As Integer
         Dim itensseparados() As String = {"", ""}
         Dim Vitens, COntemtabela, addicionarFK As String
-        Dim tabela, CampoID As String
+        Dim Numero, NomeTabela As String
         Dim Qtdinserir, QtdExcluir, QtdTabeladeletadas As Integer
 
 
@@ -273,8 +273,8 @@ if @PrecisaCriar > 0
             For w = 0 To 1
                 itensseparados(w) = Form1.lstPasta.Items(i).SubItems(w).Text
             Next
-            tabela = itensseparados(0)
-            CampoID = itensseparados(1)
+            Numero = itensseparados(0)
+            NomeTabela = itensseparados(1)
             Dim ScriptNovoBanco, VariavelBanco As String
 
             ScriptNovoBanco = ""
@@ -287,18 +287,18 @@ if @PrecisaCriar > 0
             itensseparadosII = ""
             FinalvalorII = ""
 
-            Form1.txtScript.Text = Form1.txtScript.Text & vbNewLine & CampoID
+            Form1.txtScript.Text = Form1.txtScript.Text & vbNewLine & NomeTabela
 
-            If (System.IO.File.Exists("C:\Taltedex_\Atualizacao\NovoBancoDados\ColunasDasTabelas\" & CampoID & ".txt") = True) Then
+            If (System.IO.File.Exists("C:\Taltedex_\Atualizacao\NovoBancoDados\ColunasDasTabelas\" & NomeTabela & ".txt") = True) Then
 
-                Dim readerII As New System.IO.StreamReader("C:\Taltedex_\Atualizacao\NovoBancoDados\ColunasDasTabelas\" & CampoID & ".txt")
+                Dim readerII As New System.IO.StreamReader("C:\Taltedex_\Atualizacao\NovoBancoDados\ColunasDasTabelas\" & NomeTabela & ".txt")
                 Dim line As String = readerII.ReadToEnd()
                 readerII.Close()
                 ScriptNovoBanco = line
-                Form1.txtScript.Text = Form1.txtScript.Text & vbNewLine & CampoID
+                Form1.txtScript.Text = Form1.txtScript.Text & vbNewLine & NomeTabela
                 QtdTabeladeletadas += 1
 
-                If CampoID = "tblDadosEmpresa" Then
+                If NomeTabela = "tblDadosEmpresa" Then
 
                 End If
 
@@ -308,12 +308,12 @@ if @PrecisaCriar > 0
 declare @TemATabela as int;
 declare @PrecisaCriar as int;
 
-set @TemATabela = (select COUNT(*) from " & My.Settings.Nome_Banco & ".information_schema.tables where TABLE_NAME = 'Temporario_" & CampoID & "')
+set @TemATabela = (select COUNT(*) from " & My.Settings.Nome_Banco & ".information_schema.tables where TABLE_NAME = 'Temporario_" & NomeTabela & "')
 
 if @TemATabela > 0
-insert into Temporario_" & CampoID & "
+insert into Temporario_" & NomeTabela & "
 (" & ScriptNovoBanco & ") 
-select  " & ScriptNovoBanco & " from " & CampoID & ""
+select  " & ScriptNovoBanco & " from " & NomeTabela & ""
 
                 conII = New SqlConnection(strConII)
                 CmdII = New SqlCommand(strCmdInt, conII)
@@ -324,7 +324,7 @@ select  " & ScriptNovoBanco & " from " & CampoID & ""
                     drII = CmdII.ExecuteReader
 
 
-                    If CampoID = "tblIBPT" Then
+                    If NomeTabela = "tblIBPT" Then
 
                     End If
                 Catch ex As Exception
@@ -355,7 +355,7 @@ select  " & ScriptNovoBanco & " from " & CampoID & ""
         Dim i, w, qtditem As Integer
         Dim itensseparados() As String = {"", ""}
         Dim Vitens, COntemtabela, addicionarFK As String
-        Dim tabela, CampoID As String
+        Dim Numero, NomeTabela As String
         Dim Qtdinserir, QtdExcluir, QtdTabeladeletadas As Integer
 
 
@@ -371,8 +371,8 @@ select  " & ScriptNovoBanco & " from " & CampoID & ""
             For w = 0 To 1
                 itensseparados(w) = Form1.lstPasta.Items(i).SubItems(w).Text
             Next
-            tabela = itensseparados(0)
-            CampoID = itensseparados(1)
+            Numero = itensseparados(0)
+            NomeTabela = itensseparados(1)
             Dim ScriptNovoBanco, VariavelBanco As String
 
             ScriptNovoBanco = ""
@@ -386,9 +386,9 @@ select  " & ScriptNovoBanco & " from " & CampoID & ""
             FinalvalorII = ""
 
 
-            If (System.IO.File.Exists("C:\Taltedex_\Atualizacao\NovoBancoDados\ColunasDasTabelas\" & CampoID & ".txt") = True) Then
+            If (System.IO.File.Exists("C:\Taltedex_\Atualizacao\NovoBancoDados\ColunasDasTabelas\" & NomeTabela & ".txt") = True) Then
 
-                Dim readerII As New System.IO.StreamReader("C:\Taltedex_\Atualizacao\NovoBancoDados\ColunasDasTabelas\" & CampoID & ".txt")
+                Dim readerII As New System.IO.StreamReader("C:\Taltedex_\Atualizacao\NovoBancoDados\ColunasDasTabelas\" & NomeTabela & ".txt")
                 Dim line As String = readerII.ReadToEnd()
                 readerII.Close()
                 ScriptNovoBanco = line
@@ -401,10 +401,10 @@ select  " & ScriptNovoBanco & " from " & CampoID & ""
 declare @TemATabela as int;
 declare @PrecisaCriar as int;
 
-set @TemATabela = (select COUNT(*) from " & My.Settings.Nome_Banco & ".information_schema.tables where TABLE_NAME = 'Temporario_" & CampoID & "')
+set @TemATabela = (select COUNT(*) from " & My.Settings.Nome_Banco & ".information_schema.tables where TABLE_NAME = 'Temporario_" & NomeTabela & "')
 
 if @TemATabela > 0
-DROP TABLE " & CampoID & ""
+DROP TABLE " & NomeTabela & ""
 
                 conII = New SqlConnection(strConII)
                 CmdII = New SqlCommand(strCmdInt, conII)
@@ -439,7 +439,7 @@ DROP TABLE " & CampoID & ""
         Dim i, w, qtditem As Integer
         Dim itensseparados() As String = {"", ""}
         Dim Vitens, COntemtabela, addicionarFK As String
-        Dim tabela, CampoID As String
+        Dim Numero, NomeTabela As String
         Dim Qtdinserir, QtdExcluir, QtdTabeladeletadas As Integer
 
         Qtdinserir = 0
@@ -454,8 +454,8 @@ DROP TABLE " & CampoID & ""
             For w = 0 To 1
                 itensseparados(w) = Form1.lstPasta.Items(i).SubItems(w).Text
             Next
-            tabela = itensseparados(0)
-            CampoID = itensseparados(1)
+            Numero = itensseparados(0)
+            NomeTabela = itensseparados(1)
             Dim ScriptNovoBanco, VariavelBanco As String
 
             ScriptNovoBanco = ""
@@ -468,24 +468,24 @@ DROP TABLE " & CampoID & ""
             itensseparadosII = ""
             FinalvalorII = ""
 
-            If (System.IO.File.Exists("C:\Taltedex_\Atualizacao\NovoBancoDados\ColunasDasTabelas\" & CampoID & ".txt") = True) Then
+            If (System.IO.File.Exists("C:\Taltedex_\Atualizacao\NovoBancoDados\ColunasDasTabelas\" & NomeTabela & ".txt") = True) Then
 
-                Dim readerII As New System.IO.StreamReader("C:\Taltedex_\Atualizacao\NovoBancoDados\ColunasDasTabelas\" & CampoID & ".txt")
+                Dim readerII As New System.IO.StreamReader("C:\Taltedex_\Atualizacao\NovoBancoDados\ColunasDasTabelas\" & NomeTabela & ".txt")
                 Dim line As String = readerII.ReadToEnd()
                 readerII.Close()
                 ScriptNovoBanco = line
 
                 QtdTabeladeletadas += 1
 
-                If CampoID = "tblDadosEmpresa" Then
+                If NomeTabela = "tblDadosEmpresa" Then
                     Dim strCmdInt As String = "
 declare @qtdImage as int;
 set @qtdImage  = (SELECT COUNT(COLUMN_NAME) AS resultado FROM INFORMATION_SCHEMA.COLUMNS
-WHERE TABLE_NAME = '" & CampoID & "' AND  COLUMN_NAME = 'LogoEmpresa')
+WHERE TABLE_NAME = '" & NomeTabela & "' AND  COLUMN_NAME = 'LogoEmpresa')
 
 
 if @qtdImage = 0
-ALTER TABLE " & CampoID & " ADD LogoEmpresa image"
+ALTER TABLE " & NomeTabela & " ADD LogoEmpresa image"
 
                     conII = New SqlConnection(strConII)
                     CmdII = New SqlCommand(strCmdInt, conII)
