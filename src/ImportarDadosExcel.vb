@@ -55,10 +55,10 @@ Module ImportarDadosExcel
                     If ConsultarTabelaIBPTExiste(NomeArquivoSalvar, Estado) Then
                         Continue For
                     End If
-                    Tela = ""
+                    TextoCsv = ""
                     Dim matriz1(,) As String
-                    ' Exportar_IBPT parses the module field Tela that this call fills, not the
-                    ' returned grid, so the load must come right before it. Clearing Tela first
+                    ' Exportar_IBPT parses the module field TextoCsv that this call fills, not the
+                    ' returned grid, so the load must come right before it. Clearing TextoCsv first
                     ' keeps a failed read from exporting the previous file.
                     matriz1 = CarregarCsv(PastaImportacao & "\" & ArquivoNome)
                     Exportar_IBPT(Estado)
@@ -248,11 +248,11 @@ Module ImportarDadosExcel
     Private Sub ImportarExcel_csc(PastaArquivo, Arquivo)
         Try
 
-            Tela = ""
+            TextoCsv = ""
             Dim matriz1(,) As String
             matriz1 = CarregarCsv(PastaArquivo)
             If Arquivo = "CFOP" Then
-                If Tela <> "" Then
+                If TextoCsv <> "" Then
                     ' The CFOP, IBGE and Sat tables are loaded only while they are empty; a table
                     ' that has rows keeps them and the file is ignored.
                     If BuscarExixtenciaTabelas("CFOP") Then
@@ -262,14 +262,14 @@ Module ImportarDadosExcel
 
             End If
             If Arquivo = "IBGE" Then
-                If Tela <> "" Then
+                If TextoCsv <> "" Then
                     If BuscarExixtenciaTabelas("IBGE") Then
                         Call Exportar_IBGE()
                     End If
                 End If
             End If
             If Arquivo = "Sat" Then
-                If Tela <> "" Then
+                If TextoCsv <> "" Then
                     If BuscarExixtenciaTabelas("Sat") Then
                         Call Exportar_Sat()
                     End If
@@ -287,7 +287,7 @@ Module ImportarDadosExcel
     ''' Holds the accent-stripped text of the last CSV read. CarregarCsv writes it, callers clear it
     ''' before reading, and the Exportar subs parse it, so files go through one at a time.
     ''' </summary>
-    Dim Tela As String = ""
+    Dim TextoCsv As String = ""
     Private Function CarregarCsv(ByVal nomeArquivo As String) As String(,)
         Dim result As String(,) = New String(-1, -1) {}
 
@@ -306,7 +306,7 @@ Module ImportarDadosExcel
             Dim total_of_lines As Integer = arrLines.Length
             ' The grid width comes from the first line split on commas, while the exporters split
             ' on semicolons. Every line needs at least as many commas as the first; otherwise the
-            ' index throws, Tela stays as the caller left it, and nothing from this file is
+            ' index throws, TextoCsv stays as the caller left it, and nothing from this file is
             ' exported. An empty file throws the same way.
             Dim total_of_cols As Integer = arrLines(0).Split(New Char() {","c}).Length
             Dim arrData(0 To total_of_lines - 1, 0 To total_of_cols - 1) As String
@@ -332,9 +332,9 @@ Module ImportarDadosExcel
                     Mensagens += vbCrLf & strLin
                 End If
             Next
-            ' Tela gets every line, header included, joined by CR LF; the exporters skip the first
-            ' line as the header.
-            Tela = Mensagens
+            ' TextoCsv gets every line, header included, joined by CR LF; the exporters skip the
+            ' first line as the header.
+            TextoCsv = Mensagens
             result = arrData
         Catch ex As Exception
 
@@ -347,7 +347,7 @@ Module ImportarDadosExcel
     Private Sub Exportar_IBGE()
 
         Try
-            Dim text As String = Tela
+            Dim text As String = TextoCsv
             Dim lineas As String() = text.Split(vbCrLf)
             Dim num As Integer = 0
             For Each Linha In lineas
@@ -410,7 +410,7 @@ Module ImportarDadosExcel
     End Sub
     Private Sub Exportar_Sat()
         Try
-            Dim text As String = Tela
+            Dim text As String = TextoCsv
             Dim lineas As String() = text.Split(vbCrLf)
             Dim num As Integer = 0
             For Each Linha In lineas
@@ -555,7 +555,7 @@ INSERT INTO dbo.tblIBGE
     Private Sub Exportar_CFOP()
 
         Try
-            Dim text As String = Tela
+            Dim text As String = TextoCsv
             Dim lineas As String() = text.Split(vbCrLf)
             Dim num As Integer = 0
 
@@ -651,7 +651,7 @@ INSERT INTO dbo.tblCFOP
     Private Sub Exportar_IBPT(Estado)
 
         Try
-            Dim text As String = Tela
+            Dim text As String = TextoCsv
             Dim lineas As String() = text.Split(vbCrLf)
             Dim num As Integer = 0
 
