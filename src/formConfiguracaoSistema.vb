@@ -160,13 +160,13 @@ Public Class formConfiguracaoSistema
         If lstConfiguracao.SelectedItems.Count > 0 Then
             ' SubItems(0) is the item's own text, which holds the id column.
             Dim id As String = lstConfiguracao.SelectedItems.Item(0).SubItems(0).Text
-            Dim Pesquisarusuario As String = "SELECT * FROM tblConfiguracaoGeral  (NOLOCK) WHERE  id = @id"
+            Dim PesquisarConfiguracao As String = "SELECT * FROM tblConfiguracaoGeral  (NOLOCK) WHERE  id = @id"
             Dim minhacoleção As New AutoCompleteStringCollection
             Dim fullname As String
             'Chama a string de conexão strCon e passa parametros
             'para o banco de dados
             con = New SqlConnection(strCon)
-            Cmd = New SqlCommand(Pesquisarusuario, con)
+            Cmd = New SqlCommand(PesquisarConfiguracao, con)
             Cmd.Parameters.AddWithValue("@id", id)
             Try
                 con.Open()
@@ -243,13 +243,13 @@ Public Class formConfiguracaoSistema
                 id = lstView1(0)
                 descricao = lstView1(1)
 
-                Dim Pesquisarusuario As String = "SELECT * FROM tblConfiguracaoGeral  (NOLOCK) WHERE  id = @id"
+                Dim PesquisarConfiguracao As String = "SELECT * FROM tblConfiguracaoGeral  (NOLOCK) WHERE  id = @id"
                 Dim minhacoleção As New AutoCompleteStringCollection
                 Dim fullname As String
                 'Chama a string de conexão strCon e passa parametros
                 'para o banco de dados
                 con = New SqlConnection(strCon)
-                Cmd = New SqlCommand(Pesquisarusuario, con)
+                Cmd = New SqlCommand(PesquisarConfiguracao, con)
                 Cmd.Parameters.AddWithValue("@id", id)
                 Try
                     con.Open()
