@@ -16,22 +16,22 @@ Module CriarbancodadosOnline
             Dim Qtipo As String = ""
             Dim Qtamanho As String = ""
             Dim Qcolumt As String = ""
-            Dim ConnStr As New SqlConnection("server = " & My.Settings.Local_Servidor & ";database = " & My.Settings.Nome_Banco & ";
+            Dim connTabelas As New SqlConnection("server = " & My.Settings.Local_Servidor & ";database = " & My.Settings.Nome_Banco & ";
    uid = " & My.Settings.Usuario_Banco & "; pwd = " & My.Settings.Senha_Banco & "")
             Dim conn1 As New SqlConnection("server = " & My.Settings.Local_Servidor & ";database = " & My.Settings.Nome_Banco & ";
    uid = " & My.Settings.Usuario_Banco & "; pwd = " & My.Settings.Senha_Banco & "")
             ' XTYPE 'U' limits the list to user tables, leaving out views, procedures and system
             ' objects.
             Dim cmd1 As New SqlCommand("SELECT name FROM SYSOBJECTS WHERE XTYPE='U'")
-            cmd1.Connection = ConnStr
+            cmd1.Connection = connTabelas
             Dim ds1 As DataSet = New DataSet
             Dim da1 As New SqlDataAdapter
 
             Try
-                ConnStr.Open()
+                connTabelas.Open()
                 da1.SelectCommand = cmd1
                 da1.Fill(ds1, "SYSOBJECTS")
-                ConnStr.Close()
+                connTabelas.Close()
             Catch ex As Exception
                 MsgBox("erro 1: " & ex.ToString)
                 FormBancoOnline.txtErro.Text = FormBancoOnline.txtErro.Text & vbNewLine & vbNewLine & ex.ToString()
@@ -137,18 +137,18 @@ Module CriarbancodadosOnline
             Dim UsuarioMaquina As String = Environment.MachineName
 
             Dim Script_Selecionar As String = ScriptTabela
-            Using conexao_pedido As New MySqlConnection(ConnectionString)
-                Using cmd_pedido As New MySqlCommand(Script_Selecionar, conexao_pedido)
-                    Dim dr_pedido As MySqlDataReader
+            Using conexao_online As New MySqlConnection(ConnectionString)
+                Using cmd_online As New MySqlCommand(Script_Selecionar, conexao_online)
+                    Dim dr_online As MySqlDataReader
                     Try
                         ' On failure, the script is written to a text file named after the table
                         ' so it can be run by hand. StreamWriter with only a path overwrites any
                         ' earlier file for that table.
-                        If conexao_pedido.State = ConnectionState.Open Then conexao_pedido.Dispose()
-                        conexao_pedido.Open()
+                        If conexao_online.State = ConnectionState.Open Then conexao_online.Dispose()
+                        conexao_online.Open()
                         ' Running the reader executes the create-table script. The function
                         ' returns False whether this succeeds or not.
-                        dr_pedido = cmd_pedido.ExecuteReader
+                        dr_online = cmd_online.ExecuteReader
                     Catch ex As Exception
                         FormBancoOnline.txtErro.Text = FormBancoOnline.txtErro.Text & vbNewLine & vbNewLine & ex.ToString()
 
@@ -171,22 +171,22 @@ Module CriarbancodadosOnline
     Public Async Function Salvar_Estruturas_Tabelas() As Task(Of Integer)
         Try
             Dim ScriptTabela_saida As String = ""
-            Dim ConnStr As New SqlConnection("server = " & My.Settings.Local_Servidor & ";database = " & My.Settings.Nome_Banco & ";
+            Dim connTabelas As New SqlConnection("server = " & My.Settings.Local_Servidor & ";database = " & My.Settings.Nome_Banco & ";
    uid = " & My.Settings.Usuario_Banco & "; pwd = " & My.Settings.Senha_Banco & "")
             Dim conn1 As New SqlConnection("server = " & My.Settings.Local_Servidor & ";database = " & My.Settings.Nome_Banco & ";
    uid = " & My.Settings.Usuario_Banco & "; pwd = " & My.Settings.Senha_Banco & "")
 
             Dim cmd1 As New SqlCommand("SELECT name FROM SYSOBJECTS WHERE XTYPE='U' 
 order by name ")
-            cmd1.Connection = ConnStr
+            cmd1.Connection = connTabelas
             Dim ds1 As DataSet = New DataSet
             Dim da1 As New SqlDataAdapter
 
             Try
-                ConnStr.Open()
+                connTabelas.Open()
                 da1.SelectCommand = cmd1
                 da1.Fill(ds1, "SYSOBJECTS")
-                ConnStr.Close()
+                connTabelas.Close()
             Catch ex As Exception
                 MsgBox("Erro 1: " & ex.ToString)
                 FormBancoOnline.txtErro.Text = FormBancoOnline.txtErro.Text & vbNewLine & vbNewLine & ex.ToString()
