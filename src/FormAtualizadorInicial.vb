@@ -1137,7 +1137,6 @@ DESEJA CONTINUAR A ATUALIZAÇÃO MESMO ASSIM?", vbYesNo, "ALERTA DE BACKUP")
         Dim contador_nao_existe = 0
         Dim objReader_tabelas As StreamReader 'FAZER UM ARQUIVO GERAL COM AS TABELAS DO BANCO
         Dim nomeTabela_Ler As String
-        Dim Linha_Procurando_script As String
         lstPasta.Items.Clear()
         If File.Exists("C:\Taltedex_\Atualizacao\Tabelas_Banco_Dados.txt") Then
 
@@ -1153,7 +1152,6 @@ DESEJA CONTINUAR A ATUALIZAÇÃO MESMO ASSIM?", vbYesNo, "ALERTA DE BACKUP")
                 txtScript.Text = ""
                 txtPasta.Text = ""
                 total_tabela_ler2 += 1
-                Linha_Procurando_script = nomeTabela_Ler ' existe tabela
                 'VERIFICA SE TABELA EXISTE NO BANCO
                 Dim strCmd As String
 
@@ -1164,7 +1162,7 @@ DESEJA CONTINUAR A ATUALIZAÇÃO MESMO ASSIM?", vbYesNo, "ALERTA DE BACKUP")
                 WHERE NAME = @nome"
                 con = New SqlConnection(comando_Str_banco_dados)
                 Cmd = New SqlCommand(strCmd, con)
-                Cmd.Parameters.AddWithValue("@nome", Linha_Procurando_script)
+                Cmd.Parameters.AddWithValue("@nome", nomeTabela_Ler)
                 Try
                     Dim achado As String
                     Dim arquivoScript As String
@@ -1180,8 +1178,8 @@ DESEJA CONTINUAR A ATUALIZAÇÃO MESMO ASSIM?", vbYesNo, "ALERTA DE BACKUP")
                             achado = dr.Item("encontrado").ToString
                             If achado = 0 Then
                                 'NAO ACHOU NO BANCO ENTAO CRIE E APARECE MENSAGEM DE NAO ACHADO
-                                txtPasta.Text += "Não existe no banco a tabela " & Linha_Procurando_script & vbNewLine
-                                arquivoScript = "C:\Taltedex_\Atualizacao\Tabelas_a_Criar\" & Linha_Procurando_script & ".txt"
+                                txtPasta.Text += "Não existe no banco a tabela " & nomeTabela_Ler & vbNewLine
+                                arquivoScript = "C:\Taltedex_\Atualizacao\Tabelas_a_Criar\" & nomeTabela_Ler & ".txt"
 
                                 If File.Exists(arquivoScript) Then
 
@@ -1206,7 +1204,7 @@ DESEJA CONTINUAR A ATUALIZAÇÃO MESMO ASSIM?", vbYesNo, "ALERTA DE BACKUP")
 
                     End If
                 Catch ex As Exception
-                    Dim Mensgaem As String = "Falha ao consultar no banco de dados na tabela " & Linha_Procurando_script & "!"
+                    Dim Mensgaem As String = "Falha ao consultar no banco de dados na tabela " & nomeTabela_Ler & "!"
                     txtBancoDados.Text += Mensgaem & vbNewLine
                 Finally
                     con.Dispose()
@@ -1252,10 +1250,8 @@ DESEJA CONTINUAR A ATUALIZAÇÃO MESMO ASSIM?", vbYesNo, "ALERTA DE BACKUP")
         If Not script = "" Then
             Dim strCon As String
             strCon = "server = " & txtServidor.Text & ";database = " & txtNomeBancoDados.Text & "; uid = " & txtUsuarioBanco.Text & "; pwd = " & txtSenhaBanco.Text & ""
-            Dim strCmd As String
-            strCmd = script
             con = New SqlConnection(strCon)
-            Cmd = New SqlCommand(strCmd, con)
+            Cmd = New SqlCommand(script, con)
             Try
                 con.Open()
                 Cmd.ExecuteNonQuery()
