@@ -1669,6 +1669,7 @@ insert into tblSoftwereHouse (RasaoSocial, NomeFantasia,
         Catch exce As Exception
             Dim resultado As String = "Erro ao buscar tabelas do banco " & txtNomeBancoDados.Text & "!"
             txtBancoDados.Text &= resultado & vbCrLf
+            Return False
         End Try
         Dim quantidade As Integer = 0
         Dim QtdRegistros As Integer = 0
@@ -1722,6 +1723,7 @@ insert into tblSoftwereHouse (RasaoSocial, NomeFantasia,
         Catch exce As Exception
             Dim resultado As String = "Erro ao buscar tabelas do banco " & txtNomeBancoDados.Text & "!"
             txtBancoDados.Text &= resultado & vbCrLf
+            Return False
         End Try
         Dim quantidade As Integer = 0
         Dim QtdRegistros As Integer = 0

@@ -142,6 +142,14 @@ INSERT INTO tblConfiguracaoAcai (Descricao, Definicao, Obs) VALUES ('Tamanho', '
             Assert.Equal({"UsarBalanca"}, listadas)
             Assert.Equal("EMPRESA EXEMPLO LTDA", Banco.Valor("COMERCIAL", "SELECT RasaoSocial FROM tblSoftwereHouse"))
             Assert.NotNull(Pastas.Coluna("COMERCIAL", "tblConfiguracaoterminal", "UsarTaxaServicoTerminal"))
+
+            ' A database without tblConfiguracaoAcai: the settings are written and the failed query is reported.
+            Banco.Executar("REFERENCIA", "DROP TABLE tblConfiguracaoAcai")
+            File.Delete(Pastas.Atualizacao & "\Incluir_Configuracoes\UsarBalanca.txt")
+            bancos.SelectedItem = "REFERENCIA"
+            Tela.Clicar(form, "btnSalvar_configuracao")
+            Assert.True(File.Exists(Pastas.Atualizacao & "\Incluir_Configuracoes\UsarBalanca.txt"))
+            Assert.Contains("Erro ao buscar tabelas do banco REFERENCIA!", Tela.Controle(Of TextBox)(form, "txtBancoDados").Text)
         End Using
     End Sub
 
